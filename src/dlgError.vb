@@ -1,0 +1,3 @@
+Partial Public Class dlgError
+
+End Class

@@ -1,0 +1,54 @@
+Partial Class frmContentManager
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents imgTabIcons As System.Windows.Forms.ImageList
+    Friend WithEvents tabRemoteImages As System.Windows.Forms.TabPage
+    Friend WithEvents tabLocalicons As System.Windows.Forms.TabPage
+    Friend WithEvents tabLocalimages As System.Windows.Forms.TabPage
+    Friend WithEvents tabRoot As System.Windows.Forms.TabControl
+    Friend WithEvents splitImagesContainer As System.Windows.Forms.SplitContainer
+    Friend WithEvents lstImages As System.Windows.Forms.ListView
+    Friend WithEvents lstimagePreviews As System.Windows.Forms.ImageList
+    Friend WithEvents treeImages As System.Windows.Forms.TreeView
+    Friend WithEvents tabTrackingDatabase As System.Windows.Forms.TabPage
+    Friend WithEvents tblimagesContainer As System.Windows.Forms.TableLayoutPanel
+    Friend WithEvents tblimagesInstructionsContainer As System.Windows.Forms.TableLayoutPanel
+    Friend WithEvents picLocalimagesStatusIcon As System.Windows.Forms.PictureBox
+    Friend WithEvents labelLocalImagesStatus As System.Windows.Forms.Label
+    Friend WithEvents tblImagesCategoryControls As System.Windows.Forms.TableLayoutPanel
+    Friend WithEvents btnAddLocalImagesCategory As System.Windows.Forms.Button
+    Friend WithEvents tblIconsContainer As System.Windows.Forms.TableLayoutPanel
+    Friend WithEvents splitIconsContainer As System.Windows.Forms.SplitContainer
+    Friend WithEvents tblIconsCategoryControls As System.Windows.Forms.TableLayoutPanel
+    Friend WithEvents treeIcons As System.Windows.Forms.TreeView
+    Friend WithEvents btnAddLocalIconsCategory As System.Windows.Forms.Button
+    Friend WithEvents lstIcons As System.Windows.Forms.ListView
+    Friend WithEvents tblIconsInstructionsContainer As System.Windows.Forms.TableLayoutPanel
+    Friend WithEvents picLocaliconsStatusIcon As System.Windows.Forms.PictureBox
+    Friend WithEvents labelLocaliconsStatus As System.Windows.Forms.Label
+    Friend WithEvents lsticonPreviews As System.Windows.Forms.ImageList
+    Friend WithEvents webTrackingDatabase As System.Windows.Forms.WebBrowser
+    Friend WithEvents FolderBrowserDialog As System.Windows.Forms.FolderBrowserDialog
+    Friend WithEvents tabRemoteIcons As System.Windows.Forms.TabPage
+    Friend WithEvents tblRemoteImagesContainer As System.Windows.Forms.TableLayoutPanel
+    Friend WithEvents tblRemoteImagesInfo As System.Windows.Forms.TableLayoutPanel
+    Friend WithEvents picRemoteImagesStatusIcon As System.Windows.Forms.PictureBox
+    Friend WithEvents labelRemoteImagesStatus As System.Windows.Forms.Label
+    Friend WithEvents tblRemoteImagesControls As System.Windows.Forms.TableLayoutPanel
+    Friend WithEvents btnRemoteImagesSyncToPC As System.Windows.Forms.Button
+    Friend WithEvents btnRemoteImagesMergeSync As System.Windows.Forms.Button
+    Friend WithEvents ToolTip1 As System.Windows.Forms.ToolTip
+    Friend WithEvents btnRemoteImagesReload As System.Windows.Forms.Button
+    Friend WithEvents splitRemoteImages As System.Windows.Forms.SplitContainer
+    Friend WithEvents tblRemoteImagesContent As System.Windows.Forms.TableLayoutPanel
+    Friend WithEvents tblRemoteImagesPCs As System.Windows.Forms.TableLayoutPanel
+    Friend WithEvents radioRemoteImagesPCsAll As System.Windows.Forms.RadioButton
+    Friend WithEvents tblTrackingDatabaseControls As System.Windows.Forms.TableLayoutPanel
+    Friend WithEvents progressRemoteImages As System.Windows.Forms.ProgressBar
+    Friend WithEvents tblRemoteImagesCategoryContainer As System.Windows.Forms.TableLayoutPanel
+    Friend WithEvents treeRemoteImages As System.Windows.Forms.TreeView
+    Friend WithEvents btnAddRemoteImagesCategory As System.Windows.Forms.Button
+    Friend WithEvents lstRemoteImages As System.Windows.Forms.ListView
+    Friend WithEvents lstRemoteImagePreviews As System.Windows.Forms.ImageList
+    Friend WithEvents btnRemoteImagesToggleSharing As System.Windows.Forms.Button
+End Class
