@@ -547,11 +547,6 @@ Partial Module Functions
 
     End Sub
 
-    Public Enum OnlineCollectionTypes
-        Icon
-        Image
-    End Enum
-
     ''' <summary>
     ''' Returns the local thumbnail path. With no declared type, the result is an Object holding a
     ''' String.

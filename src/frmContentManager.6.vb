@@ -281,7 +281,7 @@ TryGetRemoteCatalog:
                 tblPCRadio.Parent = tblRemoteImagesPCs
 
                 ' Add the handler for the CheckedChanged event
-                AddHandler tblPCRadio.CheckedChanged, AddressOf btnRemoteImagesPCs_CheckedChanged
+                AddHandler tblPCRadio.CheckedChanged, AddressOf commonRemoteImagesRadios_CheckedChanged
 
                 ' Add the radio button's reference to the array
                 RemoteImagesComputerRadios.add(tblPCRadio)
@@ -332,7 +332,7 @@ TryGetRemoteCatalog:
                 tblPCRadio.Parent = tblRemoteIconsPCs
 
                 ' Add the handler for the CheckedChanged event
-                AddHandler tblPCRadio.CheckedChanged, AddressOf btnRemoteIconsPCs_CheckedChanged
+                AddHandler tblPCRadio.CheckedChanged, AddressOf commonRemoteIconsRadios_CheckedChanged
 
                 ' Add the radio button's reference to the array
                 RemoteIconsComputerRadios.add(tblPCRadio)

@@ -276,7 +276,7 @@ Partial Public Class frmContentManager
         End If
     End Sub
 
-    Private Sub treeRemoteImages_AfterSelect(ByVal sender As System.Windows.Forms.TreeView, ByVal e As System.Windows.Forms.TreeViewEventArgs)
+    Private Sub treeRemoteImages_AfterSelect(ByVal sender As System.Windows.Forms.TreeView, ByVal e As System.Windows.Forms.TreeViewEventArgs) Handles treeRemoteImages.AfterSelect
         ' Reloading is skipped while Booting is set or while the remote pane is not Idle. The
         ' highlight below is still applied in either case.
         If Not Booting And RemoteImagesData.CurrentMode = RemoteControlsOperatingMode.Idle Then

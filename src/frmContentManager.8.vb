@@ -40,7 +40,7 @@ Partial Public Class frmContentManager
         sender.SelectedNode.ForeColor = SystemColors.HighlightText
     End Sub
 
-    Private Sub radioRemoteImagesPCsAll_CheckedChanged(ByVal sender As System.Windows.Forms.RadioButton, ByVal e As System.EventArgs)
+    Private Sub radioRemoteImagesPCsAll_CheckedChanged(ByVal sender As System.Windows.Forms.RadioButton, ByVal e As System.EventArgs) Handles radioRemoteImagesPCsAll.CheckedChanged
         commonRemoteImagesRadios_CheckedChanged(sender, e)
     End Sub
     Private Sub radioRemoteIconsPCsAll_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles radioRemoteIconsPCsAll.CheckedChanged
@@ -115,7 +115,7 @@ Partial Public Class frmContentManager
 
         ' The name is checked before anything is added, so an invalid name leaves the tree
         ' unchanged.
-        If Not IsValidFileName(n) Then
+        If Not clsGenericFunctions.IsValidFileName(n) Then
             MsgBox("Invalid name specified. Please try again and type a valid folder name", vbExclamation)
             Exit Sub
         End If
@@ -148,7 +148,7 @@ Partial Public Class frmContentManager
 
         Dim cPath As String = NodeID & "\" & n
 
-        If Not IsValidFileName(n) Then
+        If Not clsGenericFunctions.IsValidFileName(n) Then
             MsgBox("Invalid name specified. Please try again and type a valid folder name", vbExclamation)
             Exit Sub
         End If
@@ -351,7 +351,7 @@ Partial Public Class frmContentManager
             Return
         End If
 
-        If Not IsValidFileName(e.Label) Then
+        If Not clsGenericFunctions.IsValidFileName(e.Label) Then
             MsgBox("Please specifiy a valid folder name", vbExclamation, "Invalid name")
             e.CancelEdit = True
             Return
@@ -366,13 +366,13 @@ Partial Public Class frmContentManager
         ReLoadCurrentRemoteCategory(RemoteMaintenanceTypes.Images)
     End Sub
     Private Sub lstRemoteImages_AfterLabelEdit(ByVal sender As System.Windows.Forms.ListView, _
-                                         ByVal e As System.Windows.Forms.LabelEditEventArgs)
+                                         ByVal e As System.Windows.Forms.LabelEditEventArgs) Handles lstRemoteImages.AfterLabelEdit
         If e.Label = vbNullString Then
             e.CancelEdit = True
             Return
         End If
 
-        If Not IsValidFileName(e.Label) Then
+        If Not clsGenericFunctions.IsValidFileName(e.Label) Then
             MsgBox("Please specifiy a valid file name", vbExclamation, "Invalid name")
             e.CancelEdit = True
             Return
@@ -403,7 +403,7 @@ Partial Public Class frmContentManager
             Return
         End If
 
-        If Not IsValidFileName(e.Label) Then
+        If Not clsGenericFunctions.IsValidFileName(e.Label) Then
             MsgBox("Please specifiy a valid folder name", vbExclamation, "Invalid name")
             e.CancelEdit = True
             Return
@@ -415,13 +415,13 @@ Partial Public Class frmContentManager
         ReLoadCurrentRemoteCategory(RemoteMaintenanceTypes.Icons)
     End Sub
     Private Sub lstRemoteIcons_AfterLabelEdit(ByVal sender As System.Windows.Forms.ListView, _
-                                         ByVal e As System.Windows.Forms.LabelEditEventArgs)
+                                         ByVal e As System.Windows.Forms.LabelEditEventArgs) Handles lstRemoteIcons.AfterLabelEdit
         If e.Label = vbNullString Then
             e.CancelEdit = True
             Return
         End If
 
-        If Not IsValidFileName(e.Label) Then
+        If Not clsGenericFunctions.IsValidFileName(e.Label) Then
             MsgBox("Please specifiy a valid file name", vbExclamation, "Invalid name")
             e.CancelEdit = True
             Return

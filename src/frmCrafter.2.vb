@@ -277,9 +277,9 @@ End Sub
                 tblCategoryPreviews.Controls.Add(xCurrentPictureBox)
 
                 ToolTip.SetToolTip(xCurrentPictureBox, xCurrentPictureBox.Tag)
-                AddHandler xCurrentPictureBox.MouseHover, AddressOf Me.TemplateSelector_Hover
-                AddHandler xCurrentPictureBox.MouseLeave, AddressOf Me.TemplateSelector_LeaveHover
-                AddHandler xCurrentPictureBox.Click, AddressOf Me.TemplateSelector_Click
+                AddHandler xCurrentPictureBox.MouseHover, AddressOf Me.tblCategoryPreviewsThumbnail_MouseHover
+                AddHandler xCurrentPictureBox.MouseLeave, AddressOf Me.tblCategoryPreviewsThumbnail_MouseLeave
+                AddHandler xCurrentPictureBox.Click, AddressOf Me.tblCategoryPreviewsThumbnail_Click
 
             End With
 

@@ -159,7 +159,7 @@ Partial Public Class frmCrafter
 				' A group parent gets no click handler. Only its children can be picked.
 				If thisAddon.Attributes("is_group_parent").Count = 0 Then
 					If Not thISDisabled Then
-						AddHandler thisRow.Click, AddressOf folderStyleAddonSelectorChildless
+						AddHandler thisRow.Click, AddressOf FolderStyleAddonSelector_ItemClick
 					End If
 				Else
 					' More bloat-y routine to find children
@@ -204,7 +204,7 @@ Partial Public Class frmCrafter
 									ChildRow.Enabled = False
 								Else
 									ChildRow.Enabled = True
-									AddHandler ChildRow.Click, AddressOf folderStyleAddonSelectorChildrened
+									AddHandler ChildRow.Click, AddressOf FolderStyleAddonSelector_ItemClick
 								End If
 
 								thisRow.DropDownItems.Add(ChildRow)
