@@ -1,0 +1,8 @@
+#!/bin/bash
+# Starts Fenbelia under Mono, in the Windows-path setup of shared/PLAN.md: ./run.sh [switches] [targets]
+# (needs an X display; where there is none: xvfb-run -a ./run.sh ...)
+here="$(cd "$(dirname "$0")" && pwd)"
+[ -f "$here/stubs/winpaths/winpaths.so" ] || gcc -shared -fPIC -O2 -o "$here/stubs/winpaths/winpaths.so" "$here/stubs/winpaths/winpaths.c" -ldl || exit 1
+[ -f "$here/src/bin/Debug/Fenbelia.exe" ] || dotnet build "$here/src/Fenbelia.vbproj" -v q -nologo >&2 || exit 1
+export MONO_IOMAP=all temp=/tmp PATH="$here/stubs/bin:$PATH"
+LD_PRELOAD="$here/stubs/winpaths/winpaths.so" exec mono "$here/src/bin/Debug/Fenbelia.exe" "$@"
