@@ -291,6 +291,27 @@ Partial Module Functions
 
     End Function
 
+    ''' <summary>
+    ''' True when the icons database holds an icon of that type with exactly that category and name.
+    ''' </summary>
+    Public Function CheckIfIconExistsInDBbyName(ByVal IconType As IconTypes, ByVal Category As String, ByVal Name As String) As Boolean
+
+        ' Namespaces
+        Dim XnamespaceIcons As XNamespace = "http://Fenbelia_DBtables_Icons"
+        Dim Xicon As XName = XnamespaceIcons + "icon"
+        Dim Xtype As XName = XnamespaceIcons + "type"
+        Dim Xcategory As XName = XnamespaceIcons + "category"
+        Dim Xname As XName = XnamespaceIcons + "name"
+
+        ' Reloaded first, so icons saved since (by this or another instance) are counted.
+        Vars.Databases.Icons.Reload()
+        Return (From IconXElement As XElement In Vars.Databases.Icons.Data.Elements(Xicon)
+                Where (IconXElement.Elements(Xtype).Value = IconType.ToString) _
+                      AndAlso (Category = IconXElement.Elements(Xcategory).Value) _
+                      AndAlso (Name = IconXElement.Elements(Xname).Value)).Any
+
+    End Function
+
 #End Region
 
 #Region "New Icon Bar MD5 Item DB"

@@ -444,6 +444,32 @@ Partial Module Functions
 
     End Sub
 
+    ''' <summary>
+    ''' Builds the basic .ico of a template in its natural colour, or in the Color or the Texture given as
+    ''' "category/name", into ProgramPaths.DistroIcons, from the base-size and 16x16 images that BuildAllThumbnails
+    ''' has just registered for it: "&lt;template&gt;\(Natural).ico", "&lt;template&gt;\Colors\&lt;category&gt; -
+    ''' &lt;name&gt;.ico" or "&lt;template&gt;\Textures\&lt;category&gt; - &lt;name&gt;.ico".
+    ''' </summary>
+    Sub BuildDistroFinalIcon(ByVal Template As String, ByVal Color As String, ByVal Texture As String, ByVal Reserved As Object)
+
+        Dim BaseSize As String = DistroSettings.Elements(XNamespace.Get("http://FenbeliaDistroSettings").GetName("onscreen_thumbnail_sizes")).Elements(XNamespace.Get("http://FenbeliaDistroSettings").GetName("base_image")).Value
+        Dim KeyFormat As String, TargetFile As String
+
+        If Color <> Nothing Then
+            KeyFormat = $"/Colors/{Template}/{{0}}/{Color}"
+            TargetFile = $"{ProgramPaths.DistroIcons}\{Template}\Colors\{Color.Replace("/", " - ")}.ico"
+        ElseIf Texture <> Nothing Then
+            KeyFormat = $"/Textures/Raw/{Template}/{{0}}/{Texture}"
+            TargetFile = $"{ProgramPaths.DistroIcons}\{Template}\Textures\{Texture.Replace("/", " - ")}.ico"
+        Else
+            KeyFormat = $"/Templates/{Template}/{{0}}/(Natural)"
+            TargetFile = $"{ProgramPaths.DistroIcons}\{Template}\(Natural).ico"
+        End If
+
+        GenerateIconFromBasicSourcesWithResampling(ItemObjectCollections.Retrieve(String.Format(KeyFormat, BaseSize)), ItemObjectCollections.Retrieve(String.Format(KeyFormat, "16x16")), TargetFile)
+
+    End Sub
+
 #End Region
 
 #End Region

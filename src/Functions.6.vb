@@ -582,4 +582,52 @@ Partial Module Functions
 
     End Sub
 
+    ''' <summary>
+    ''' Assigns IconFile to the folder ObjectPath through its Desktop.ini, replacing any icon set before (the
+    ''' inverse of RemoveIconFromFolder). An icon of the collections (its file is "&lt;icon guid&gt;.ico") is
+    ''' copied into the folder and recorded in the tracking database, so that a removal deletes the copy; a
+    ''' DirectSet icon already sits in the folder and is named as it is. Returns False, after telling the user,
+    ''' when the folder doesn't exist or can't be written.
+    ''' </summary>
+    Function SetIconToFSobject(ByVal IconFile As String, ByVal ObjectPath As String, ByVal AssignationType As IconAssignationTypes) As Boolean
+
+        If Not Directory.Exists(ObjectPath) OrElse Not clsGenericFunctions.IsDirectoryWritable(ObjectPath) Then
+            MsgBox("The next directory can't be updated:" & vbCrLf & vbCrLf & "• " & ObjectPath & vbCrLf & vbCrLf & "Please check if it exists and it can be writable by your user account and try again.", _
+                   MsgBoxStyle.Exclamation, "Access denied or invalid path")
+            Return False
+        End If
+
+        RemoveIconFromFolder({ObjectPath})
+
+        Dim SourceIcon As New FileInfo(IconFile)
+        Dim FolderIcon As String = ObjectPath & "\" & SourceIcon.Name
+
+        If AssignationType <> IconAssignationTypes.DirectSet Then
+            SourceIcon.CopyTo(FolderIcon, True)
+
+            Databases.TrackingDB.Reload()
+            Databases.TrackingDB.Data.Add(<entry xmlns="http://Fenbelia_DBtables_TrackingDB">
+                                              <icon_guid><%= Path.GetFileNameWithoutExtension(SourceIcon.Name) %></icon_guid>
+                                              <object_path><%= ObjectPath %></object_path>
+                                              <assignment_date><%= Now.ToString %></assignment_date>
+                                              <assignment_local_username><%= My.User.Name %></assignment_local_username>
+                                          </entry>)
+            Databases.TrackingDB.Save()
+        End If
+
+        Dim DesktopIni As New clsIniFile(ObjectPath & "\" & "Desktop.ini")
+        DesktopIni.WriteString(".ShellClassInfo", "IconFile", SourceIcon.Name)
+        DesktopIni.WriteString(".ShellClassInfo", "IconIndex", "0")
+
+        ' Explorer reads Desktop.ini only in a System folder; RemoveIconFromFolder takes these marks off again.
+        File.SetAttributes(FolderIcon, File.GetAttributes(FolderIcon) Or FileAttributes.Hidden)
+        File.SetAttributes(ObjectPath & "\" & "Desktop.ini", FileAttributes.Hidden Or FileAttributes.System)
+        File.SetAttributes(ObjectPath, File.GetAttributes(ObjectPath) Or FileAttributes.System)
+
+        ForceWindowsExplorerFolderRefreshing(ObjectPath)
+        WriteLog("Icon " & IconFile & " set to " & ObjectPath)
+        Return True
+
+    End Function
+
 End Module
