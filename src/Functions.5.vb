@@ -59,13 +59,7 @@ Partial Module Functions
             partsNo += 1
             Dim magickImage1 As ImageMagickObject.MagickImage
 
-            Dim tempCLSID As System.Guid = _
-        New System.Guid("5630be5a-3f5f-4bca-a511-ad6a6386cac1")
-            'Instantiate the COM object with the CLSID.
-            magickImage1 = _
-                CType(System.Activator.CreateInstance( _
-                    System.Type.GetTypeFromCLSID(tempCLSID)), _
-                ImageMagickObject.MagickImage)
+            magickImage1 = New ImageMagickObject.MagickImage
 
             Dim oRet As Object
             Try
@@ -94,7 +88,7 @@ Partial Module Functions
                     End If
                 Next
             Else
-                newFile1.Delete()
+                GifExtractTempFileName = ns
             End If
 
 

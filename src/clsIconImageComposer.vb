@@ -523,7 +523,7 @@ Public Class clsIconImageComposer
 
 
         Dim IMThumbnailer As ImageMagickObject.MagickImage
-        IMThumbnailer = Activator.CreateInstance(Type.GetTypeFromCLSID(New Guid("5630BE5A-3F5F-4BCA-A511-AD6A6386CAC1")))
+        IMThumbnailer = New ImageMagickObject.MagickImage
 
         Dim IMagickOutput
 
@@ -738,7 +738,7 @@ Public Class clsIconImageComposer
 
                 Dim shrinkedImage As ImageMagickObject.MagickImage
 
-                shrinkedImage = Activator.CreateInstance(Type.GetTypeFromCLSID(New Guid("5630BE5A-3F5F-4BCA-A511-AD6A6386CAC1")))
+                shrinkedImage = New ImageMagickObject.MagickImage
 
                 Try
                     OTFX_resultingPaths = shrinkedImage.Convert(aParams)
@@ -914,7 +914,7 @@ Public Class clsIconImageComposer
 
         Dim shrinkedImage2 As ImageMagickObject.MagickImage
 
-        shrinkedImage2 = Activator.CreateInstance(Type.GetTypeFromCLSID(New Guid("5630BE5A-3F5F-4BCA-A511-AD6A6386CAC1")))
+        shrinkedImage2 = New ImageMagickObject.MagickImage
 
         Try
             OTFX_resultingPaths = shrinkedImage2.Convert(aParams)
@@ -972,7 +972,7 @@ Public Class clsIconImageComposer
         paramsOutput(ParamsLastPos) = LayerAsAlpha
         ParamsLastPos = ParamsLastPos + 1
 
-        IMThumbnailer = Activator.CreateInstance(Type.GetTypeFromCLSID(New Guid("5630BE5A-3F5F-4BCA-A511-AD6A6386CAC1")))
+        IMThumbnailer = New ImageMagickObject.MagickImage
 
         Try
             OTFX_resultingPaths = IMThumbnailer.Convert(paramsOutput)
@@ -1024,7 +1024,7 @@ Public Class clsIconImageComposer
         params(paramsIdx) = compositeFile
         paramsIdx = paramsIdx + 1
 
-        ApplyCompositeToCanvas = Activator.CreateInstance(Type.GetTypeFromCLSID(New Guid("5630BE5A-3F5F-4BCA-A511-AD6A6386CAC1")))
+        ApplyCompositeToCanvas = New ImageMagickObject.MagickImage
 
         Try
             OTFX_resultingPaths = ApplyCompositeToCanvas.Convert(params)
@@ -1142,7 +1142,7 @@ Public Class clsIconImageComposer
         paramsOutput(ParamsLastPos) = CanvasAlphaBkPath
         ParamsLastPos = ParamsLastPos + 1
 
-        canvasAlphaBk = Activator.CreateInstance(Type.GetTypeFromCLSID(New Guid("5630BE5A-3F5F-4BCA-A511-AD6A6386CAC1")))
+        canvasAlphaBk = New ImageMagickObject.MagickImage
 
 
         Try
@@ -1182,7 +1182,7 @@ Public Class clsIconImageComposer
         Dim ParamsLastPos = 0
 
         Dim IMagickShowText As ImageMagickObject.MagickImage
-        IMagickShowText = Activator.CreateInstance(Type.GetTypeFromCLSID(New Guid("5630BE5A-3F5F-4BCA-A511-AD6A6386CAC1")))
+        IMagickShowText = New ImageMagickObject.MagickImage
 
         Dim bimg As New PictureBox
         bimg.SizeMode = PictureBoxSizeMode.AutoSize
@@ -1423,7 +1423,7 @@ Public Class clsIconImageComposer
 
         End Select
 
-        IMThumbnailer = Activator.CreateInstance(Type.GetTypeFromCLSID(New Guid("5630BE5A-3F5F-4BCA-A511-AD6A6386CAC1")))
+        IMThumbnailer = New ImageMagickObject.MagickImage
 
         Dim OTFX_resultingPaths
         Dim RunParam As Object()
@@ -1591,7 +1591,7 @@ Public Class clsIconImageComposer
                 Dim XO
                 Dim shrinkedImage As ImageMagickObject.MagickImage
 
-                shrinkedImage = Activator.CreateInstance(Type.GetTypeFromCLSID(New Guid("5630BE5A-3F5F-4BCA-A511-AD6A6386CAC1")))
+                shrinkedImage = New ImageMagickObject.MagickImage
 
                 Try
                     XO = shrinkedImage.Convert(params)
@@ -1676,7 +1676,7 @@ Public Class clsIconImageComposer
         Params(ParamsLastPos) = FillProportionCanvas
         ParamsLastPos = ParamsLastPos + 1
 
-        converted = Activator.CreateInstance(Type.GetTypeFromCLSID(New Guid("5630BE5A-3F5F-4BCA-A511-AD6A6386CAC1")))
+        converted = New ImageMagickObject.MagickImage
 
         Try
             convResult = converted.Convert(Params)
@@ -1761,7 +1761,7 @@ Public Class clsIconImageComposer
         paramsIdx = paramsIdx + 1
 
         Dim IMThumbnailer As ImageMagickObject.MagickImage
-        IMThumbnailer = Activator.CreateInstance(Type.GetTypeFromCLSID(New Guid("5630BE5A-3F5F-4BCA-A511-AD6A6386CAC1")))
+        IMThumbnailer = New ImageMagickObject.MagickImage
 
         Try
             Dim IMagickOutput
@@ -1795,7 +1795,7 @@ Public Class clsIconImageComposer
         params(paramsIdx) = overLayedFile
         paramsIdx = paramsIdx + 1
 
-        IMThumbnailer = Activator.CreateInstance(Type.GetTypeFromCLSID(New Guid("5630BE5A-3F5F-4BCA-A511-AD6A6386CAC1")))
+        IMThumbnailer = New ImageMagickObject.MagickImage
 
         Try
             Dim IMagickOutput
@@ -1857,7 +1857,7 @@ Public Class clsIconImageComposer
         params(paramsIdx) = XtractAlphaNot
         paramsIdx = paramsIdx + 1
 
-        IMThumbnailer = Activator.CreateInstance(Type.GetTypeFromCLSID(New Guid("5630BE5A-3F5F-4BCA-A511-AD6A6386CAC1")))
+        IMThumbnailer = New ImageMagickObject.MagickImage
 
         Try
             Dim IMagickOutput
