@@ -190,7 +190,7 @@ Partial Module Functions
                 Dim item As XElement = <FolderColor/>
                 Dim xelement_loaded As XElement = XDocument.Load(FileName).Root
                 Dim Folder_info As DirectoryInfo = New DirectoryInfo(FileName)
-                Dim top_path As String = Folder_info.FullName.Replace("\" & Folder_info.Name, "")
+                Dim top_path As String = Folder_info.Parent.Name
                 Dim pos As Int16 = top_path.LastIndexOf("\")
                 top_path = top_path.Substring(pos + 1)
                 xelement_loaded.Add(<category xmlns="http://FenbeliaFolderColor"><%= top_path %></category>)
@@ -260,7 +260,7 @@ Partial Module Functions
                 Dim Folder_info As DirectoryInfo = New DirectoryInfo(FileName)
                 ' FileName is wrapped as a DirectoryInfo, so Parent is the folder of Profile.xml
                 ' and Parent.Parent is the folder above it, used as the category.
-                Dim top_path As String = Folder_info.Parent.Parent.ToString
+                Dim top_path As String = Folder_info.Parent.Parent.Name
                 xelement_loaded.Add(<category xmlns="http://FenbeliaFolderTexture"><%= top_path %></category>)
 
                 '~~> Add full paths to be pointed by XAMLs properly

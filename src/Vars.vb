@@ -160,7 +160,7 @@ Module Vars
                 If Line.Trim() = "" Then Continue For
                 Dim Fields = Line.Trim.Split(Chr(9))
                 Dim MD5sum = Fields(0)
-                Dim Path = ProgramPaths.DistroCollections & "\" & Fields(1).Replace("/", "\")
+                Dim Path = IO.Path.GetFullPath(ProgramPaths.DistroCollections & "\" & Fields(1).Replace("/", "\"))
                 MD5sumsByPath.Add(Path, MD5sum)
             Next
             WriteLog("Loaded.")
@@ -428,7 +428,7 @@ Module Vars
                        "application in your security software for this issue to be fixed, or " &
                        "you will face a new license file being generated for this computer " &
                        "on every further run.", MsgBoxStyle.Critical, "Problem writing footprint file")
-                SplashController.Update("show", 0)
+                SplashController.Update("%show%", 0)
             End Try
         End If
 
