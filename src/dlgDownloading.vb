@@ -1,0 +1,3 @@
+Public Class dlgDownloading
+
+End Class

@@ -1,0 +1,37 @@
+Public Class StartupTests
+
+    <Fact>
+    Public Sub ProgressController_drives_the_one_splash_by_its_tokens()
+        Dim splash As New frmSplashScreen
+        Fenbelia.My.MyProject.Application.SplashScreen = splash
+        Try
+            splash.Show()
+            ' Each caller makes its own controller; all of them act on the application's splash.
+            Dim pc As New clsProgressController(clsProgressController.TargetTypes.Splash)
+            pc.Update("%init_progress_bar%", 4)
+            Assert.Equal(4, splash.ProgressBar.Maximum)
+            Assert.Equal(0, splash.ProgressBar.Value)
+
+            Call New clsProgressController(clsProgressController.TargetTypes.Splash).Update("Loading collections...", 0)
+            Assert.Equal("Loading collections...", splash.LoadingStatus.Text)
+            Assert.Equal(1, splash.ProgressBar.Value)
+
+            pc.Update("%fill_to_maximum%", 0)
+            Assert.Equal(4, splash.ProgressBar.Value)
+            Assert.Equal("Loading collections...", splash.LoadingStatus.Text)
+
+            pc.Update("%hide%", 0)
+            Assert.False(splash.Visible)
+            pc.Update("%show%", 0)
+            Assert.True(splash.Visible)
+
+            pc.Update("%close%", 0)
+            Assert.True(splash.IsDisposed)
+            ' Once the splash is gone (or with /nosplash) an update does nothing.
+            pc.Update("Processing thumbnails...", 0)
+        Finally
+            Fenbelia.My.MyProject.Application.SplashScreen = Nothing
+        End Try
+    End Sub
+
+End Class
