@@ -5,6 +5,12 @@ here="$(cd "$(dirname "$0")" && pwd)"
 cd "$here" || exit 1
 gcc -shared -fPIC -O2 -o stubs/winpaths/winpaths.so stubs/winpaths/winpaths.c -ldl || exit 1
 dotnet build tests/Fenbelia.Tests.vbproj -nologo -v q || { echo "0 passed, 1 failed"; exit 1; }
+dotnet build stubs/server/Server.vbproj -nologo -v q || { echo "0 passed, 1 failed"; exit 1; }
+# The server stand-in, on a fresh data folder, for the tests that talk to www.iconsite.example.
+serverdata="$(mktemp -d)"
+mono stubs/server/bin/Debug/Server.exe "$serverdata" > "$serverdata.log" 2>&1 &
+server=$!
+trap 'kill $server 2>/dev/null; rm -rf "$serverdata" "$serverdata.log"' EXIT
 export MONO_IOMAP=all temp=/tmp PATH="$here/stubs/bin:$PATH"
 runner="$(ls -d "${NUGET_PACKAGES:-$HOME/.nuget/packages}"/xunit.runner.console/2.9.3/tools/net48)/xunit.console.exe"
 out="$(mktemp)"
