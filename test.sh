@@ -8,6 +8,7 @@ dotnet build tests/Fenbelia.Tests.vbproj -nologo -v q || { echo "0 passed, 1 fai
 dotnet build stubs/server/Server.vbproj -nologo -v q || { echo "0 passed, 1 failed"; exit 1; }
 # The server stand-in, on a fresh data folder, for the tests that talk to www.iconsite.example.
 serverdata="$(mktemp -d)"
+export FENBELIA_SERVER_DATA="$serverdata"
 mono stubs/server/bin/Debug/Server.exe "$serverdata" > "$serverdata.log" 2>&1 &
 server=$!
 trap 'kill $server 2>/dev/null; rm -rf "$serverdata" "$serverdata.log"' EXIT

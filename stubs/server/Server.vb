@@ -141,8 +141,10 @@ Module Server
 #Region "Collection items (collections/<id>/ of the data folder)"
 
     ''' <summary>
-    ''' The folder collections/&lt;id&gt;/ holds a collection as it unpacks, with the encrypted "database" and
-    ''' "database.idx" that the program's loader checks (Functions.2.vb:295-400). Nothing when there is no such item.
+    ''' The folder collections/&lt;id&gt;/ holds a collection as it unpacks into the program's Downloaded Collections
+    ''' folder: type folder, group folder, items (Colors/&lt;group&gt;/x.xml, Templates/&lt;group&gt;/&lt;template&gt;/...), with
+    ''' the encrypted "database" and "database.idx" that the program's loader checks (Functions.2.vb:295-400) in the
+    ''' group folder. Nothing when there is no such item.
     ''' </summary>
     Private Function CollectionDir(ByVal Id As String) As DirectoryInfo
         If Not SafeName(Id) Then Return Nothing

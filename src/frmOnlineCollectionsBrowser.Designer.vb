@@ -1,0 +1,52 @@
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
+Partial Class frmOnlineCollectionsBrowser
+    Inherits System.Windows.Forms.Form
+
+    'Form overrides dispose to clean up the component list.
+    <System.Diagnostics.DebuggerNonUserCode()> _
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        Try
+            If disposing AndAlso components IsNot Nothing Then
+                components.Dispose()
+            End If
+        Finally
+            MyBase.Dispose(disposing)
+        End Try
+    End Sub
+
+    'Required by the Windows Form Designer
+    Private components As System.ComponentModel.IContainer
+
+    'NOTE: The following procedure is required by the Windows Form Designer
+    'It can be modified using the Windows Form Designer.  
+    'Do not modify it using the code editor.
+    <System.Diagnostics.DebuggerStepThrough()> _
+    Private Sub InitializeComponent()
+        Me.webCollectionsBrowser = New System.Windows.Forms.WebBrowser()
+        Me.SuspendLayout()
+        '
+        'webCollectionsBrowser
+        '
+        Me.webCollectionsBrowser.AllowWebBrowserDrop = False
+        Me.webCollectionsBrowser.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.webCollectionsBrowser.IsWebBrowserContextMenuEnabled = False
+        Me.webCollectionsBrowser.Location = New System.Drawing.Point(0, 0)
+        Me.webCollectionsBrowser.MinimumSize = New System.Drawing.Size(20, 20)
+        Me.webCollectionsBrowser.Name = "webCollectionsBrowser"
+        Me.webCollectionsBrowser.Size = New System.Drawing.Size(784, 562)
+        Me.webCollectionsBrowser.TabIndex = 0
+        '
+        'frmOnlineCollectionsBrowser
+        '
+        Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
+        Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
+        Me.ClientSize = New System.Drawing.Size(784, 562)
+        Me.Controls.Add(Me.webCollectionsBrowser)
+        Me.Name = "frmOnlineCollectionsBrowser"
+        Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterScreen
+        Me.Text = "Download content packages"
+        Me.ResumeLayout(False)
+
+    End Sub
+    Friend WithEvents webCollectionsBrowser As System.Windows.Forms.WebBrowser
+End Class
