@@ -1029,7 +1029,7 @@ Module modAppOps
             End If
 
             Dim allfs = di.GetFiles(IIf(CurrentDirContentGroup = Vars.Dirnames.MyCraftedIcons, "*.ico", "*.*"))
-            Dim CurrentDirRelCat As String = di.FullName.ToString.Replace(IIf(CurrentDirContentGroup = Vars.Dirnames.MyCraftedIcons, Vars.ProgramPaths.UserCreatedIcons, Vars.ProgramPaths.UserCreatedImages), "").Trim("\")
+            Dim CurrentDirRelCat As String = di.FullName.ToString.Replace("/", "\").Replace(IIf(CurrentDirContentGroup = Vars.Dirnames.MyCraftedIcons, Vars.ProgramPaths.UserCreatedIcons, Vars.ProgramPaths.UserCreatedImages).Replace("/", "\"), "").Trim("\")
 
             Functions.WriteLog(" ├─┬─ " & IIf(CurrentDirRelCat = Nothing, "(files)", CurrentDirRelCat))
 
