@@ -5,4 +5,7 @@ here="$(cd "$(dirname "$0")" && pwd)"
 [ -f "$here/stubs/winpaths/winpaths.so" ] || gcc -shared -fPIC -O2 -o "$here/stubs/winpaths/winpaths.so" "$here/stubs/winpaths/winpaths.c" -ldl || exit 1
 [ -f "$here/src/bin/Debug/Fenbelia.exe" ] || dotnet build "$here/src/Fenbelia.vbproj" -v q -nologo >&2 || exit 1
 export MONO_IOMAP=all temp=/tmp PATH="$here/stubs/bin:$PATH"
-LD_PRELOAD="$here/stubs/winpaths/winpaths.so" exec mono "$here/src/bin/Debug/Fenbelia.exe" "$@"
+# The program takes any argument with a "/" for a switch, as on Windows: paths that exist go in Windows form.
+args=()
+for a in "$@"; do [ -e "$a" ] && a="${a//\//\\}"; args+=("$a"); done
+LD_PRELOAD="$here/stubs/winpaths/winpaths.so" exec mono "$here/src/bin/Debug/Fenbelia.exe" "${args[@]}"
