@@ -21,6 +21,12 @@ Public Module Interform_Functions
     ''' may start a newer one; the older one then stops and the newer selections stay on screen.
     ''' </summary>
     Private PreviewsUpdateRun As Integer = 0
+    ''' <summary>
+    ''' The updates running (one started through a click inside another) and the status text the first of them
+    ''' found, given back when the last one ends.
+    ''' </summary>
+    Private PreviewsUpdatesRunning As Integer = 0
+    Private StatusBeforePreviews As String
 
     ''' <summary>
     ''' Composes the icon images of the current on-screen selections at every size of PreviewThumbnailSizes
@@ -65,48 +71,54 @@ Public Module Interform_Functions
 
         Dim Previews As New Dictionary(Of String, PictureBox)(PreviewThumbnailSizes)
         Previews.Add("16x16", picPreview16)
-        Dim PreviousStatus As String = StatusLabel.Text
+        If PreviewsUpdatesRunning = 0 Then StatusBeforePreviews = StatusLabel.Text
+        PreviewsUpdatesRunning += 1
         ProgressBar.Maximum = Previews.Count
         ProgressBar.Value = 0
 
-        For Each Preview In Previews
-            Application.DoEvents()
-            If CancelOnScreenPreviewsUpdating OrElse ThisRun <> PreviewsUpdateRun Then Exit Sub
-            StatusLabel.Text = $"Composing the {Preview.Key} preview..."
+        Try
+            For Each Preview In Previews
+                Application.DoEvents()
+                If CancelOnScreenPreviewsUpdating OrElse ThisRun <> PreviewsUpdateRun Then Exit Sub
+                StatusLabel.Text = $"Composing the {Preview.Key} preview..."
 
-            ' 16x16 is drawn from the template's "small" images and areas, every other size from the "large" ones.
-            Dim Grade As XName = GetXmlNamespace(ft) + If(Preview.Key = "16x16", "small", "large")
-            Dim SizeParts() As String = Preview.Key.Split("x"c)
-            Dim TargetFile As String = $"{TargetDir}{Style} {StyleAddon} {Preview.Key}{AspectRatio}.png"
-            If RebuildExisting AndAlso File.Exists(TargetFile) Then File.Delete(TargetFile)
+                ' 16x16 is drawn from the template's "small" images and areas, every other size from the "large" ones.
+                Dim Grade As XName = GetXmlNamespace(ft) + If(Preview.Key = "16x16", "small", "large")
+                Dim SizeParts() As String = Preview.Key.Split("x"c)
+                Dim TargetFile As String = $"{TargetDir}{Style} {StyleAddon} {Preview.Key}{AspectRatio}.png"
+                If RebuildExisting AndAlso File.Exists(TargetFile) Then File.Delete(TargetFile)
 
-            ' Portrait shows its add-on image; Normal passes its add-on (flat, beveled) as the picture's effect.
-            Dim AddonImage As String = Nothing
-            If ComposedStyle = clsIconImageComposer.TargetStyle.Portrait Then
-                AddonImage = LocateAddonImage(StyleAddon, Grade.LocalName)
-                ' A template's own add-ons are located relative to the template's folder.
-                If AddonImage <> "" AndAlso Not Path.IsPathRooted(AddonImage) Then AddonImage = TemplateDir & AddonImage
+                ' Portrait shows its add-on image; Normal passes its add-on (flat, beveled) as the picture's effect.
+                Dim AddonImage As String = Nothing
+                If ComposedStyle = clsIconImageComposer.TargetStyle.Portrait Then
+                    AddonImage = LocateAddonImage(StyleAddon, Grade.LocalName)
+                    ' A template's own add-ons are located relative to the template's folder.
+                    If AddonImage <> "" AndAlso Not Path.IsPathRooted(AddonImage) Then AddonImage = TemplateDir & AddonImage
+                End If
+
+                Dim Composed As New clsIconImageComposer(TemplateDir,
+                    Layers.Elements(Grade).<ft:back>.Nodes.ToList, Layers.Elements(Grade).<ft:front>.Nodes.ToList,
+                    Template.<ft:style_params>.Elements(Grade).Elements(GetXmlNamespace(ft) + Style.ToLower).Nodes.ToList,
+                    Template.<ft:texture_params>.Elements(Grade).<ft:back>.<ft:set>.ToList, Template.<ft:texture_params>.Elements(Grade).<ft:front>.<ft:set>.ToList,
+                    TargetFile, Template.<ft:style_params>.<ft:addon_icons>.<ft:cast_in>.Value, StyleAddon,
+                    Template.<ft:style_params>.Elements(Grade).<ft:normal>.Nodes.ToList,
+                    New Size(CInt(SizeParts(0)), CInt(SizeParts(1))), ColorValue, If(SourceImage = "", Nothing, SourceImage), ComposedStyle, AddonImage,
+                    If(ComposedStyle = clsIconImageComposer.TargetStyle.Normal, StyleAddon, "flat"), TextureProfile,
+                    Template.<ft:texture_params>.Elements(Grade).<ft:back>.<ft:block_size>.Value, Template.<ft:texture_params>.Elements(Grade).<ft:front>.<ft:block_size>.Value,
+                    ColorValue = "%none%", True)
+
+                ItemObjectCollections.Add(FinalKey & Preview.Key & AspectRatio, Composed.GeneratedFileName)
+                Preview.Value.Load(Composed.GeneratedFileName)
+                ProgressBar.Value += 1
+            Next
+            CleanUpTempFiles()
+        Finally
+            PreviewsUpdatesRunning -= 1
+            If PreviewsUpdatesRunning = 0 Then
+                StatusLabel.Text = StatusBeforePreviews
+                ProgressBar.Value = 0
             End If
-
-            Dim Composed As New clsIconImageComposer(TemplateDir,
-                Layers.Elements(Grade).<ft:back>.Nodes.ToList, Layers.Elements(Grade).<ft:front>.Nodes.ToList,
-                Template.<ft:style_params>.Elements(Grade).Elements(GetXmlNamespace(ft) + Style.ToLower).Nodes.ToList,
-                Template.<ft:texture_params>.Elements(Grade).<ft:back>.<ft:set>.ToList, Template.<ft:texture_params>.Elements(Grade).<ft:front>.<ft:set>.ToList,
-                TargetFile, Template.<ft:style_params>.<ft:addon_icons>.<ft:cast_in>.Value, StyleAddon,
-                Template.<ft:style_params>.Elements(Grade).<ft:normal>.Nodes.ToList,
-                New Size(CInt(SizeParts(0)), CInt(SizeParts(1))), ColorValue, If(SourceImage = "", Nothing, SourceImage), ComposedStyle, AddonImage,
-                If(ComposedStyle = clsIconImageComposer.TargetStyle.Normal, StyleAddon, "flat"), TextureProfile,
-                Template.<ft:texture_params>.Elements(Grade).<ft:back>.<ft:block_size>.Value, Template.<ft:texture_params>.Elements(Grade).<ft:front>.<ft:block_size>.Value,
-                ColorValue = "%none%", True)
-
-            ItemObjectCollections.Add(FinalKey & Preview.Key & AspectRatio, Composed.GeneratedFileName)
-            Preview.Value.Load(Composed.GeneratedFileName)
-            ProgressBar.Value += 1
-        Next
-
-        StatusLabel.Text = PreviousStatus
-        ProgressBar.Value = 0
-        CleanUpTempFiles()
+        End Try
     End Sub
 
     ''' <summary>
