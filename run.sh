@@ -4,5 +4,7 @@
 here="$(cd "$(dirname "$0")" && pwd)"
 [ -f "$here/stubs/winpaths/winpaths.so" ] || gcc -shared -fPIC -O2 -o "$here/stubs/winpaths/winpaths.so" "$here/stubs/winpaths/winpaths.c" -ldl || exit 1
 [ -f "$here/src/bin/Debug/Fenbelia.exe" ] || dotnet build "$here/src/Fenbelia.vbproj" -v q -nologo >&2 || exit 1
+# As an installer would: the HTML helpers beside the exe go into the data root (Application.CommonAppDataPath under Mono)
+mkdir -p /usr/share/Fenbelia/Fenbelia/1.0.0 && cp -r "$here/src/bin/Debug/HTML" /usr/share/Fenbelia/Fenbelia/1.0.0/
 export MONO_IOMAP=all temp=/tmp PATH="$here/stubs/bin:$PATH"
 LD_PRELOAD="$here/stubs/winpaths/winpaths.so" exec mono "$here/src/bin/Debug/Fenbelia.exe" "$@"

@@ -329,9 +329,10 @@ Partial Public Class frmContentManager
         If Not clsGenericFunctions.IsValidFileName(e.Label) Then
             MsgBox("Please specifiy a valid flie name", MsgBoxStyle.Exclamation, "Invalid name")
             e.CancelEdit = True
+            Exit Sub
         End If
-        ' The item's path comes from the first selected item's Tag.
-        If Not RenameItem(ItemTypes.Image, sender.SelectedItems(0).tag, e.Label) Then e.CancelEdit = True
+        ' The item's path comes from the edited item's Tag.
+        If Not RenameItem(ItemTypes.Image, sender.Items(e.Item).tag, e.Label) Then e.CancelEdit = True
     End Sub
 
     '-- Icons
@@ -363,8 +364,9 @@ Partial Public Class frmContentManager
         If Not clsGenericFunctions.IsValidFileName(e.Label) Then
             MsgBox("Please specifiy a valid file name", MsgBoxStyle.Exclamation, "Invalid name")
             e.CancelEdit = True
+            Exit Sub
         End If
-        If Not RenameItem(ItemTypes.Icon, sender.SelectedItems(0).tag, e.Label) Then e.CancelEdit = True
+        If Not RenameItem(ItemTypes.Icon, sender.Items(e.Item).tag, e.Label) Then e.CancelEdit = True
     End Sub
 
 
@@ -401,7 +403,7 @@ Partial Public Class frmContentManager
                 '-- Do not procede if the target is the same as the source
                 Dim currentImage As New FileInfo(draggedItem.Tag)
                 ' Dropping onto the folder the file already lives in is a no-op.
-                If targetNode.Tag <> currentImage.Directory.ToString Then
+                If New DirectoryInfo(targetNode.Tag).FullName <> currentImage.Directory.FullName Then
                     ' The target is passed as the tree path with forward slashes and a leading
                     ' slash, root node text included. A node path "Icons\Tools" becomes
                     ' "/Icons/Tools".
@@ -447,7 +449,7 @@ Partial Public Class frmContentManager
             For Each draggedItem In selectedItems
                 '-- Do not procede if the target is the same as the source
                 Dim currentIcon As New FileInfo(draggedItem.Tag)
-                If targetNode.Tag <> currentIcon.Directory.ToString Then
+                If New DirectoryInfo(targetNode.Tag).FullName <> currentIcon.Directory.FullName Then
                     Dim currentIconFile As New FileInfo(draggedItem.Tag)
                     ' Icons are moved by their path without the extension. For example,
                     ' "...\abc.ico" is passed as "...\abc".

@@ -120,6 +120,8 @@ Partial Public Class frmContentManager
         ' Only a node with no children is filled, so calling this again does not add duplicates.
         If (Node.Nodes.Count = 0) Then
             For Each d As String In My.Computer.FileSystem.GetDirectories(DirPath)
+                ' Kept in the form the program builds its paths in (Mono hands them back with "/").
+                d = DirPath & "\" & IO.Path.GetFileName(d)
                 Dim i As Integer = d.LastIndexOf("\")
                 ' Keeps the text after the last backslash, e.g. "C:\Icons\Cats" gives "Cats".
                 Dim T As String = d.Substring(i + 1, d.Length - i - 1)
@@ -363,8 +365,8 @@ Partial Public Class frmContentManager
         Databases.TrackingDB.Save()
 
         ' Updates the row in place through the page script, passing the ID, the new path and the
-        ' row class.
-        webTrackingDatabase.Document.InvokeScript("update_item_path", New Object() {InternalItemID, FolderBrowserDialog.SelectedPath, "valid"})
+        ' row class. A browser without an engine (Mono) has no document: the page is left as it is.
+        webTrackingDatabase.Document?.InvokeScript("update_item_path", New Object() {InternalItemID, FolderBrowserDialog.SelectedPath, "valid"})
     End Sub
 
     Public Sub webBrowserCallback_TDB_Delete(InternalItemID As String)
@@ -392,7 +394,7 @@ Partial Public Class frmContentManager
         Next
 
         Databases.TrackingDB.Save()
-        webTrackingDatabase.Document.InvokeScript("remove_item", New Object() {InternalItemID})
+        webTrackingDatabase.Document?.InvokeScript("remove_item", New Object() {InternalItemID})
     End Sub
 
     Public Sub webBrowserCallback_TDB_Remove(InternalItemID As String)
@@ -404,7 +406,7 @@ Partial Public Class frmContentManager
 
         ' Takes an array of paths; a single path is wrapped in one.
         RemoveIconFromFolder({entryPath})
-        webTrackingDatabase.Document.InvokeScript("remove_item", New Object() {InternalItemID})
+        webTrackingDatabase.Document?.InvokeScript("remove_item", New Object() {InternalItemID})
     End Sub
 
 #End Region

@@ -473,7 +473,7 @@ Partial Public Class frmContentManager
         If itemType = ItemTypes.Image Then
 
             ' Update XML Database ////////////////////////////////////////////////////////////////////////////////////////
-            Dim localCategoryPath As String = FullPath.Replace(Vars.ProgramPaths.UserCreatedImages, "").Replace("/", "\")
+            Dim localCategoryPath As String = di.FullName.Replace(New DirectoryInfo(Vars.ProgramPaths.UserCreatedImages).FullName, "").Replace("/", "\").Trim("\"c)
 
             ' These namespace URIs must match the ones in the images catalogue file exactly. With
             ' any other namespace, Elements finds no records and nothing is rewritten, but Save
@@ -487,20 +487,20 @@ Partial Public Class frmContentManager
             Vars.Databases.Images.Reload()
 
             ' Load items
-            Dim ImageItems = From elem In Vars.Databases.Images.Data.Elements(itemImage) Where elem.Element(itemCategory).Value = localCategoryPath
+            Dim ImageItems = From elem In Vars.Databases.Images.Data.Elements(itemImage) Where elem.Element(itemCategory).Value.Trim("\"c) = localCategoryPath
 
             ' Update matching items
             If ImageItems.Count > 0 Then
-                ' A record matches only when its category text equals localCategoryPath exactly:
-                ' the text left after removing Vars.ProgramPaths.UserCreatedImages from FullPath,
-                ' with "/" turned to "\". Every image element needs a category child, because
+                ' A record matches when its category text, without leading or trailing "\", equals
+                ' localCategoryPath: the folder relative to the user images root, with "\"
+                ' separators. Every image element needs a category child, because
                 ' Element returns Nothing otherwise and .Value then throws. The query is lazy, so
                 ' Count and For Each each run it. Editing a matched element's category inside the
                 ' loop does not change which other elements match.
                 For Each item As XElement In ImageItems
 
                     ' Update info
-                    item.Elements(itemCategory).Value = NewName.Replace("/", "\")
+                    item.Elements(itemCategory).Value = localCategoryPath.Remove(localCategoryPath.Length - di.Name.Length) & NewName
                     ' Now.ToString() follows the current culture, so the format of the stored
                     ' last_update text depends on the user's regional settings.
                     item.Elements(itemLastUpdate).Value = Now.ToString()
@@ -519,7 +519,7 @@ Partial Public Class frmContentManager
         ElseIf itemType = ItemTypes.Icon Then
 
             ' Update XML Database ////////////////////////////////////////////////////////////////////////////////////////
-            Dim localCategoryPath As String = FullPath.Replace(Vars.ProgramPaths.UserCreatedIcons, "").Replace("/", "\")
+            Dim localCategoryPath As String = di.FullName.Replace(New DirectoryInfo(Vars.ProgramPaths.UserCreatedIcons).FullName, "").Replace("/", "\").Trim("\"c)
 
             ' These namespace URIs must match the icons catalogue file exactly, or no record is
             ' found.
@@ -532,16 +532,16 @@ Partial Public Class frmContentManager
             Vars.Databases.Icons.Reload()
 
             ' Load items
-            Dim IconItems = From elem In Vars.Databases.Icons.Data.Elements(itemIcon) Where elem.Element(itemCategory).Value = localCategoryPath
+            Dim IconItems = From elem In Vars.Databases.Icons.Data.Elements(itemIcon) Where elem.Element(itemCategory).Value.Trim("\"c) = localCategoryPath
 
             ' Update matching items
             If IconItems.Count > 0 Then
-                ' The same matching rules as for images apply: the category text must be equal
-                ' exactly, and every icon element needs a category child.
+                ' The same matching rules as for images apply, and every icon element needs a
+                ' category child.
                 For Each item As XElement In IconItems
 
                     ' Update info
-                    item.Elements(itemCategory).Value = NewName.Replace("/", "\")
+                    item.Elements(itemCategory).Value = localCategoryPath.Remove(localCategoryPath.Length - di.Name.Length) & NewName
                     item.Elements(itemLastUpdate).Value = Now.ToString()
 
                 Next
