@@ -7,4 +7,7 @@ here="$(cd "$(dirname "$0")" && pwd)"
 # As an installer would: the HTML helpers beside the exe go into the data root (Application.CommonAppDataPath under Mono)
 mkdir -p /usr/share/Fenbelia/Fenbelia/1.0.0 && cp -r "$here/src/bin/Debug/HTML" /usr/share/Fenbelia/Fenbelia/1.0.0/
 export MONO_IOMAP=all temp=/tmp PATH="$here/stubs/bin:$PATH"
-LD_PRELOAD="$here/stubs/winpaths/winpaths.so" exec mono "$here/src/bin/Debug/Fenbelia.exe" "$@"
+# The program takes any argument with a "/" for a switch, as on Windows: paths that exist go in Windows form.
+args=()
+for a in "$@"; do [ -e "$a" ] && a="${a//\//\\}"; args+=("$a"); done
+LD_PRELOAD="$here/stubs/winpaths/winpaths.so" exec mono "$here/src/bin/Debug/Fenbelia.exe" "${args[@]}"
