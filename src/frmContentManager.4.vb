@@ -268,7 +268,15 @@ Partial Public Class frmContentManager
     End Sub
 
     Private Sub btnAddLocalIconsCategory_Click(sender As System.Object, e As System.EventArgs) Handles btnAddLocalIconsCategory.Click
-        Dim parentFolder As Object = treeIcons.SelectedNode.Tag
+        AddCategory(treeIcons)
+    End Sub
+
+    ''' <summary>
+    ''' Asks for a name and makes that category folder under the tree's selected node. The category
+    ''' dialog (dlgMyIconsCategoryBrowser) makes its new categories here as well.
+    ''' </summary>
+    Friend Shared Sub AddCategory(ByVal Tree As TreeView)
+        Dim parentFolder As Object = Tree.SelectedNode.Tag
         Dim folderName As String = InputBox("Please enter a name for the category", "New Category")
 
         If folderName = Nothing Then Exit Sub
@@ -280,8 +288,8 @@ Partial Public Class frmContentManager
 
         Dim newDir As New DirectoryInfo(NewIconsCategoryPath)
         If Not newDir.Exists Then newDir.Create()
-        AddNode(treeIcons, folderName, NewIconsCategoryPath)
-        treeIcons.Focus()
+        AddNode(Tree, folderName, NewIconsCategoryPath)
+        Tree.Focus()
     End Sub
 
     ''' <summary>
@@ -289,7 +297,7 @@ Partial Public Class frmContentManager
     ''' LastNode before the selection moves, because LastNode then refers to the new node's
     ''' children.
     ''' </summary>
-    Private Sub AddNode(ByRef Tree As TreeView, ByVal PathName As String, ByVal FullPath As String)
+    Private Shared Sub AddNode(ByRef Tree As TreeView, ByVal PathName As String, ByVal FullPath As String)
         Tree.SelectedNode.Nodes.Add(PathName)
         Tree.SelectedNode.LastNode.Tag = FullPath
         Tree.SelectedNode.LastNode.ImageIndex = 0

@@ -93,7 +93,7 @@ Partial Public Class frmContentManager
 #End Region
 
 #Region "Field - Subs"
-    Private Sub LoadFolderTree(ByRef TreeControl As TreeView, path As String)
+    Friend Shared Sub LoadFolderTree(ByRef TreeControl As TreeView, path As String)
         TreeControl.Nodes.Clear()
         Dim rootNode As TreeNode
         If IO.Directory.Exists(path) Then
@@ -114,12 +114,15 @@ Partial Public Class frmContentManager
         rootNode.ExpandAll()
     End Sub
 
-    Private Sub LoadDir(DirPath As String, Node As TreeNode)
+    Friend Shared Sub LoadDir(DirPath As String, Node As TreeNode)
         ' Folders that cannot be read are skipped without stopping the listing.
         On Error Resume Next
         ' Only a node with no children is filled, so calling this again does not add duplicates.
         If (Node.Nodes.Count = 0) Then
             For Each d As String In My.Computer.FileSystem.GetDirectories(DirPath)
+                ' Mono lists the folders with "/" separators: the path is rebuilt on DirPath, as the
+                ' program writes its paths, so Tag and the name below come out as on Windows.
+                d = DirPath & "\" & IO.Path.GetFileName(d)
                 Dim i As Integer = d.LastIndexOf("\")
                 ' Keeps the text after the last backslash, e.g. "C:\Icons\Cats" gives "Cats".
                 Dim T As String = d.Substring(i + 1, d.Length - i - 1)
