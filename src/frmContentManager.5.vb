@@ -93,7 +93,7 @@ Partial Public Class frmContentManager
 #End Region
 
 #Region "Field - Subs"
-    Private Sub LoadFolderTree(ByRef TreeControl As TreeView, path As String)
+    Friend Shared Sub LoadFolderTree(ByRef TreeControl As TreeView, path As String)
         TreeControl.Nodes.Clear()
         Dim rootNode As TreeNode
         If IO.Directory.Exists(path) Then
@@ -114,7 +114,7 @@ Partial Public Class frmContentManager
         rootNode.ExpandAll()
     End Sub
 
-    Private Sub LoadDir(DirPath As String, Node As TreeNode)
+    Friend Shared Sub LoadDir(DirPath As String, Node As TreeNode)
         ' Folders that cannot be read are skipped without stopping the listing.
         On Error Resume Next
         ' Only a node with no children is filled, so calling this again does not add duplicates.
