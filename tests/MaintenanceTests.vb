@@ -10,14 +10,20 @@ Public Class MaintenanceTests
         Directory.CreateDirectory(folder)
         File.WriteAllBytes(folder & "\" & guid & ".png", File.ReadAllBytes(Vars.ProgramPaths.EmptyImage))
         Vars.Databases.Images.Reload()
-        Vars.Databases.Images.Data.Add(<img:image><img:image_guid><%= guid %></img:image_guid><img:category>\Old place</img:category></img:image>)
+        Vars.Databases.Images.Data.Add(<img:image><img:image_guid><%= guid %></img:image_guid><img:name>Moved</img:name><img:category>\Old place</img:category></img:image>)
         Vars.Databases.Images.Save()
+        Try
+            RescanAndFixCategoriesForImagesAndIcons(False, "", "")
 
-        RescanAndFixCategoriesForImagesAndIcons(False, "", "")
-
-        Vars.Databases.Images.Reload()
-        Dim record = Vars.Databases.Images.Data.<img:image>.Single(Function(i) i.<img:image_guid>.Value = guid)
-        Assert.Equal("Moved here " & guid, record.<img:category>.Value)
+            Vars.Databases.Images.Reload()
+            Dim record = Vars.Databases.Images.Data.<img:image>.Single(Function(i) i.<img:image_guid>.Value = guid)
+            Assert.Equal("Moved here " & guid, record.<img:category>.Value)
+        Finally
+            Vars.Databases.Images.Reload()
+            Vars.Databases.Images.Data.<img:image>.Where(Function(i) i.<img:image_guid>.Value = guid).Remove()
+            Vars.Databases.Images.Save()
+            Directory.Delete(folder, True)
+        End Try
     End Sub
 
     <Fact>
