@@ -238,9 +238,9 @@ Partial Module Functions
         Dim answer1 As Object = Nothing
         Do
             Try
-                ' 5000 is the timeout in milliseconds. ShowGUI shows the framework's progress
-                ' dialog.
-                My.Computer.Network.UploadFile(ZipFile1, URL, "", "", ShowGUI, 5000)
+                ' 5000 is the timeout in milliseconds. The framework's progress dialog (ShowGUI)
+                ' fails under Mono, so none is shown.
+                My.Computer.Network.UploadFile(ZipFile1, URL, "", "", False, 5000)
             Catch ex As Exception
                 Dim status As String = Nothing
                 Dim webEx As Net.WebException = ex
@@ -441,7 +441,7 @@ Partial Module Functions
         Dim answer1 As Object = Nothing
         Do
             Try
-                My.Computer.Network.UploadFile(ZipFile1, URL, "", "", ShowGUI, 5000)
+                My.Computer.Network.UploadFile(ZipFile1, URL, "", "", False, 5000)
             Catch ex As Exception
                 Dim status As String = Nothing
                 Dim webEx As Net.WebException = ex

@@ -54,6 +54,8 @@ Partial Module Functions
         xml_settings.IgnoreWhitespace = True
 
         DownloadFromOnlineCollection = ""
+        ' DownloadFile creates a missing target folder under .NET but not under Mono.
+        Directory.CreateDirectory(TargetFolder)
 
         If CollectionType = OnlineCollectionTypes.Icon Then
 

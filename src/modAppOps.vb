@@ -789,10 +789,12 @@ Module modAppOps
                             XNamespace.Get("http://Fenbelia_Releases").GetName("update")).Value
         permalink = Vars.AppServers.ReleasesUpdatersDir + "/" + version + "/" + fn
         local_updater_path = Vars.ProgramPaths.UpdatesTarget & "\" & fn
+        ' DownloadFile creates a missing target folder under .NET but not under Mono; its progress dialog fails there.
+        IO.Directory.CreateDirectory(Vars.ProgramPaths.UpdatesTarget)
 
         Do
             Try
-                My.Computer.Network.DownloadFile(permalink, local_updater_path, "", "", True, 1000, True, FileIO.UICancelOption.ThrowException)
+                My.Computer.Network.DownloadFile(permalink, local_updater_path, "", "", False, 1000, True, FileIO.UICancelOption.ThrowException)
             Catch ex As Exception
                 If TypeOf ex Is OperationCanceledException Then
                     Return False

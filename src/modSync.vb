@@ -527,6 +527,7 @@ RetryPoint:
             objResponse = objRequest.GetResponse()
             sreader = New IO.StreamReader(objResponse.GetResponseStream)
             strResult = sreader.ReadToEnd()
+            sreader.Close()
         Catch ex As Exception
             Dim RepeatOrNot As MsgBoxResult = MsgBox("Can't get access to fenbelia's Content Management server script!" & vbCrLf & vbCrLf & "Please wait a few seconds and try again. If the problem persists, please visit our support forum and open a request for assistance." & vbCrLf & vbCrLf & "Response:" & vbCrLf & vbCrLf & ex.ToString, MsgBoxStyle.Exclamation + MsgBoxStyle.YesNo + MsgBoxStyle.OkCancel, "Network error")
             ' Stop if the user wants to stop due to unreachable network
@@ -680,7 +681,7 @@ RetryPoint:
             End If
             ' Item has been located (as it's ours), so if name or category have changed the item data need uploading
             If CheckLocalFirstOrDefault.<img:name>.Value <> CheckRemoteFirstOrDefault.<img:name>.Value Or _
-                CheckLocalFirstOrDefault.<img:category>.Value <> CheckRemoteFirstOrDefault.<img:category>.Value Then
+                CheckLocalFirstOrDefault.<img:category>.Value.Trim("\") <> CheckRemoteFirstOrDefault.<img:category>.Value.Trim("\") Then
                 ' Only name and category are compared. A changed bitmap with the same name and
                 ' category yields None.
                 Return TransferrableFlags.Item_data_only
@@ -713,7 +714,7 @@ RetryPoint:
             End If
             ' Item has been located (as it's ours), so if name or category have changed the item data need uploading
             If CheckLocalFirstOrDefault.<ico:name>.Value <> CheckRemoteFirstOrDefault.<ico:name>.Value Or _
-                CheckLocalFirstOrDefault.<ico:category>.Value <> CheckRemoteFirstOrDefault.<ico:category>.Value Then
+                CheckLocalFirstOrDefault.<ico:category>.Value.Trim("\") <> CheckRemoteFirstOrDefault.<ico:category>.Value.Trim("\") Then
                 Return TransferrableFlags.Item_data_only
             End If
             Return TransferrableFlags.None
@@ -747,9 +748,9 @@ RetryPoint:
             End If
             ' Item found locally, so its data need to be updated only if title or category are different
             If CheckLocalFirstOrDefault.<img:name>.Value <> CheckRemoteFirstOrDefault.<img:name>.Value Or _
-                CheckLocalFirstOrDefault.<img:category>.Value <> CheckRemoteFirstOrDefault.<img:category>.Value Then
-                ' Image categories are compared as stored, so "\Work" and "Work" count as
-                ' different and trigger a data update.
+                CheckLocalFirstOrDefault.<img:category>.Value.Trim("\") <> CheckRemoteFirstOrDefault.<img:category>.Value.Trim("\") Then
+                ' Categories are compared with outer backslashes trimmed, as for icons, so "\Work"
+                ' and "Work" count as equal.
                 Return TransferrableFlags.Item_data_only
             End If
             Return TransferrableFlags.None
@@ -1003,7 +1004,7 @@ RetryPoint:
             ' while "C:\Icons\Work\a.ico" passes. The trailing separator was trimmed from both
             ' sides, so "C:\Icons\" and "C:\Icons" compare equal.
             Return FullCandidate.Equals(FullBase, StringComparison.OrdinalIgnoreCase) OrElse _
-                FullCandidate.StartsWith(FullBase & "\", StringComparison.OrdinalIgnoreCase)
+                FullCandidate.StartsWith(FullBase & IO.Path.DirectorySeparatorChar, StringComparison.OrdinalIgnoreCase)
         Catch ex As Exception
             ' Invalid characters or an overlong path make GetFullPath throw. This counts as
             ' outside the base, so the item is skipped.

@@ -116,7 +116,8 @@ Module Content
                 End Using
             Next
         End Using
-        Dim Kind As String = If(Entries.ContainsKey("type"), Encoding.ASCII.GetString(Entries("type")).Trim, "")
+        ' The program writes "type" with a byte order mark, which the reader drops.
+        Dim Kind As String = If(Entries.ContainsKey("type"), New StreamReader(New MemoryStream(Entries("type"))).ReadToEnd.Trim, "")
         If Account = "" OrElse (Kind <> "image" AndAlso Kind <> "icon") OrElse Not Entries.ContainsKey(Kind & ".xml") Then
             Reply(Context, 400, "text/plain", "Bad submission")
             Return
