@@ -8,7 +8,7 @@ Partial Public Class frmContentManager
 #Region " (1) Handles sync process for IMAGES "
 
     ''' <summary>
-    ''' Runs SyncTypes.Download for the selected local image category. A node must be selected, or
+    ''' Runs SyncTypes.To_server for the selected local image category. A node must be selected, or
     ''' SelectedNode.FullPath throws before any control changes. With the TreeView's default "\"
     ''' separator and a root node whose text equals Vars.Dirnames.MySourceImages, a FullPath of
     ''' "root\Animals\Cats" becomes "/Animals/Cats". If the root text differs, the root name stays
@@ -38,7 +38,7 @@ Partial Public Class frmContentManager
         ' sync buttons fixed while Sync is running, so relativePath stays valid for the whole run.
         tblLocalImagesSyncControls.Enabled = False
         '/// Run core Sync method /////////////////////////////////////////////////////////////////////////////////////
-        Dim syncResult As Object = Sync(SyncTypes.Download, RemoteMaintenanceTypes.Images, relativePath, picLocalimagesStatusIcon, labelLocalImagesStatus, progressLocalimages)
+        Dim syncResult As Object = Sync(SyncTypes.To_server, RemoteMaintenanceTypes.Images, relativePath, picLocalimagesStatusIcon, labelLocalImagesStatus, progressLocalimages)
         '/// Restore controls //////////////////////////////////////////////////////////////////////////////////////////
         ' Unlock
         StopCurrentSyncOperation = False
@@ -73,7 +73,7 @@ Partial Public Class frmContentManager
 
     ''' <summary>
     ''' This follows the same backup, run, restore and reload sequence as the download handler
-    ''' above, but with SyncTypes.Merge.
+    ''' above, but with SyncTypes.MergeSyncUP.
     ''' </summary>
     Private Sub btnLocalImagesMerge_Click(sender As System.Object, e As System.EventArgs) Handles btnLocalImagesMerge.Click
         '/// Get relative path /////////////////////////////////////////////////////////////////////////////////////////
@@ -92,7 +92,7 @@ Partial Public Class frmContentManager
         splitImagesContainer.Enabled = False
         tblLocalImagesSyncControls.Enabled = False
         '/// Run core sync ////////////////////////////////////////////////////////////////////////////////////////////
-        Dim syncResult As Object = Sync(SyncTypes.Merge, RemoteMaintenanceTypes.Images, relativePath, picLocalimagesStatusIcon, labelLocalImagesStatus, progressLocalimages)
+        Dim syncResult As Object = Sync(SyncTypes.MergeSyncUP, RemoteMaintenanceTypes.Images, relativePath, picLocalimagesStatusIcon, labelLocalImagesStatus, progressLocalimages)
         '/// Restore controls //////////////////////////////////////////////////////////////////////////////////////////
         ' Unlock
         StopCurrentSyncOperation = False
@@ -142,7 +142,7 @@ Partial Public Class frmContentManager
         splitIconsContainer.Enabled = False
         tblLocaliconsSyncControls.Enabled = False
         '/// Run core sync ////////////////////////////////////////////////////////////////////////////////////////////
-        Dim syncResult As Object = Sync(SyncTypes.Download, RemoteMaintenanceTypes.Icons, relativePath, picLocaliconsStatusIcon, labelLocaliconsStatus, ProgressLocalicons)
+        Dim syncResult As Object = Sync(SyncTypes.To_server, RemoteMaintenanceTypes.Icons, relativePath, picLocaliconsStatusIcon, labelLocaliconsStatus, ProgressLocalicons)
         '/// Restore controls //////////////////////////////////////////////////////////////////////////////////////////
         ' Unlock
         StopCurrentSyncOperation = False
@@ -172,7 +172,7 @@ Partial Public Class frmContentManager
     End Sub
 
     ''' <summary>
-    ''' Runs SyncTypes.Merge for the selected local icon category, using the same sequence as the
+    ''' Runs SyncTypes.MergeSyncUP for the selected local icon category, using the same sequence as the
     ''' handlers above.
     ''' </summary>
     Private Sub btnLocaliconsMerge_Click(sender As System.Object, e As System.EventArgs) Handles btnLocaliconsMerge.Click
@@ -192,7 +192,7 @@ Partial Public Class frmContentManager
         splitIconsContainer.Enabled = False
         tblLocaliconsSyncControls.Enabled = False
         '/// Run core sync ////////////////////////////////////////////////////////////////////////////////////////////
-        Dim syncResult As Object = Sync(SyncTypes.Merge, RemoteMaintenanceTypes.Icons, relativePath, picLocaliconsStatusIcon, labelLocaliconsStatus, ProgressLocalicons)
+        Dim syncResult As Object = Sync(SyncTypes.MergeSyncUP, RemoteMaintenanceTypes.Icons, relativePath, picLocaliconsStatusIcon, labelLocaliconsStatus, ProgressLocalicons)
         '/// Restore controls //////////////////////////////////////////////////////////////////////////////////////////
         ' Unlock
         StopCurrentSyncOperation = False
@@ -237,7 +237,7 @@ Partial Public Class frmContentManager
     End Sub
 
     ''' <summary>
-    ''' Runs SyncTypes.Upload for the selected remote image category. The path is built from the
+    ''' Runs SyncTypes.From_server for the selected remote image category. The path is built from the
     ''' remote tree the same way, so its root node text must equal Vars.Dirnames.MySourceImages for
     ''' the root to be stripped. On success the local list is refreshed through
     ''' btnLocalImagesReload.PerformClick, which raises Click only while that button is visible and
@@ -260,7 +260,7 @@ Partial Public Class frmContentManager
         splitRemoteImages.Enabled = False
         tblRemoteImagesControls.Enabled = False
         '/// Run core sync ////////////////////////////////////////////////////////////////////////////////////////////
-        Dim syncResult As Object = Sync(SyncTypes.Upload, RemoteMaintenanceTypes.Images, relativePath, picRemoteImagesStatusIcon, labelRemoteImagesStatus, progressRemoteImages)
+        Dim syncResult As Object = Sync(SyncTypes.From_server, RemoteMaintenanceTypes.Images, relativePath, picRemoteImagesStatusIcon, labelRemoteImagesStatus, progressRemoteImages)
 
         '/// Restore controls //////////////////////////////////////////////////////////////////////////////////////////
         ' Unlock
@@ -287,7 +287,7 @@ Partial Public Class frmContentManager
     End Sub
 
     ''' <summary>
-    ''' Runs SyncTypes.UpDownMerge for the selected remote image category. On success both the local
+    ''' Runs SyncTypes.mergeSyncDOWN for the selected remote image category. On success both the local
     ''' image list and the current remote category are reloaded.
     ''' </summary>
     Private Sub btnRemoteImagesMergeSync_Click(sender As System.Object, e As System.EventArgs) Handles btnRemoteImagesMergeSync.Click
@@ -307,7 +307,7 @@ Partial Public Class frmContentManager
         splitRemoteImages.Enabled = False
         tblRemoteImagesControls.Enabled = False
         '/// Run core sync ////////////////////////////////////////////////////////////////////////////////////////////
-        Dim syncResult As Object = Sync(SyncTypes.UpDownMerge, RemoteMaintenanceTypes.Images, relativePath, picRemoteImagesStatusIcon, labelRemoteImagesStatus, progressRemoteImages)
+        Dim syncResult As Object = Sync(SyncTypes.mergeSyncDOWN, RemoteMaintenanceTypes.Images, relativePath, picRemoteImagesStatusIcon, labelRemoteImagesStatus, progressRemoteImages)
         '/// Restore controls //////////////////////////////////////////////////////////////////////////////////////////
         ' Unlock
         StopCurrentSyncOperation = False
@@ -354,7 +354,7 @@ Partial Public Class frmContentManager
         splitRemoteIcons.Enabled = False
         tblRemoteIconsControls.Enabled = False
         '/// Run core sync ////////////////////////////////////////////////////////////////////////////////////////////
-        Dim syncResult As Object = Sync(SyncTypes.Upload, RemoteMaintenanceTypes.Icons, relativePath, picRemoteIconsStatusIcon, labelremoteIconsStatus, progressRemoteIcons)
+        Dim syncResult As Object = Sync(SyncTypes.From_server, RemoteMaintenanceTypes.Icons, relativePath, picRemoteIconsStatusIcon, labelremoteIconsStatus, progressRemoteIcons)
         '/// Restore controls //////////////////////////////////////////////////////////////////////////////////////////
         ' Unlock
         StopCurrentSyncOperation = False
@@ -380,7 +380,7 @@ Partial Public Class frmContentManager
     End Sub
 
     ''' <summary>
-    ''' Runs SyncTypes.UpDownMerge for the selected remote icon category, with the same restore and
+    ''' Runs SyncTypes.mergeSyncDOWN for the selected remote icon category, with the same restore and
     ''' reload steps as the upload handler above.
     ''' </summary>
     Private Sub btnRemoteIconsMergeSync_Click(sender As System.Object, e As System.EventArgs) Handles btnRemoteIconsMergeSync.Click
@@ -400,7 +400,7 @@ Partial Public Class frmContentManager
         splitRemoteIcons.Enabled = False
         tblRemoteIconsControls.Enabled = False
         '/// Run core sync ////////////////////////////////////////////////////////////////////////////////////////////
-        Dim syncResult As Object = Sync(SyncTypes.UpDownMerge, RemoteMaintenanceTypes.Icons, relativePath, picRemoteIconsStatusIcon, labelremoteIconsStatus, progressRemoteIcons)
+        Dim syncResult As Object = Sync(SyncTypes.mergeSyncDOWN, RemoteMaintenanceTypes.Icons, relativePath, picRemoteIconsStatusIcon, labelremoteIconsStatus, progressRemoteIcons)
         '/// Restore controls //////////////////////////////////////////////////////////////////////////////////////////
         ' Unlock
         StopCurrentSyncOperation = False

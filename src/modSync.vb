@@ -23,11 +23,6 @@ Module modSync
         ''' </summary>
         MergeSyncUP
         mergeSyncDOWN
-        ' The names that the Content Manager's buttons pass (their tooltips tell the direction).
-        Download = To_server
-        Upload = From_server
-        Merge = MergeSyncUP
-        UpDownMerge = mergeSyncDOWN
     End Enum
 
     ''' <summary>
