@@ -268,7 +268,15 @@ Partial Public Class frmContentManager
     End Sub
 
     Private Sub btnAddLocalIconsCategory_Click(sender As System.Object, e As System.EventArgs) Handles btnAddLocalIconsCategory.Click
-        Dim parentFolder As Object = treeIcons.SelectedNode.Tag
+        AddCategory(treeIcons)
+    End Sub
+
+    ''' <summary>
+    ''' Asks for a name and makes that category folder under the tree's selected node. The category
+    ''' dialog (dlgMyIconsCategoryBrowser) makes its new categories here as well.
+    ''' </summary>
+    Friend Shared Sub AddCategory(ByVal Tree As TreeView)
+        Dim parentFolder As Object = Tree.SelectedNode.Tag
         Dim folderName As String = InputBox("Please enter a name for the category", "New Category")
 
         If folderName = Nothing Then Exit Sub
@@ -280,8 +288,8 @@ Partial Public Class frmContentManager
 
         Dim newDir As New DirectoryInfo(NewIconsCategoryPath)
         If Not newDir.Exists Then newDir.Create()
-        AddNode(treeIcons, folderName, NewIconsCategoryPath)
-        treeIcons.Focus()
+        AddNode(Tree, folderName, NewIconsCategoryPath)
+        Tree.Focus()
     End Sub
 
     ''' <summary>
@@ -289,7 +297,7 @@ Partial Public Class frmContentManager
     ''' LastNode before the selection moves, because LastNode then refers to the new node's
     ''' children.
     ''' </summary>
-    Private Sub AddNode(ByRef Tree As TreeView, ByVal PathName As String, ByVal FullPath As String)
+    Private Shared Sub AddNode(ByRef Tree As TreeView, ByVal PathName As String, ByVal FullPath As String)
         Tree.SelectedNode.Nodes.Add(PathName)
         Tree.SelectedNode.LastNode.Tag = FullPath
         Tree.SelectedNode.LastNode.ImageIndex = 0
@@ -329,9 +337,10 @@ Partial Public Class frmContentManager
         If Not clsGenericFunctions.IsValidFileName(e.Label) Then
             MsgBox("Please specifiy a valid flie name", MsgBoxStyle.Exclamation, "Invalid name")
             e.CancelEdit = True
+            Exit Sub
         End If
-        ' The item's path comes from the first selected item's Tag.
-        If Not RenameItem(ItemTypes.Image, sender.SelectedItems(0).tag, e.Label) Then e.CancelEdit = True
+        ' The item's path comes from the edited item's Tag.
+        If Not RenameItem(ItemTypes.Image, sender.Items(e.Item).tag, e.Label) Then e.CancelEdit = True
     End Sub
 
     '-- Icons
@@ -363,8 +372,9 @@ Partial Public Class frmContentManager
         If Not clsGenericFunctions.IsValidFileName(e.Label) Then
             MsgBox("Please specifiy a valid file name", MsgBoxStyle.Exclamation, "Invalid name")
             e.CancelEdit = True
+            Exit Sub
         End If
-        If Not RenameItem(ItemTypes.Icon, sender.SelectedItems(0).tag, e.Label) Then e.CancelEdit = True
+        If Not RenameItem(ItemTypes.Icon, sender.Items(e.Item).tag, e.Label) Then e.CancelEdit = True
     End Sub
 
 
@@ -401,7 +411,7 @@ Partial Public Class frmContentManager
                 '-- Do not procede if the target is the same as the source
                 Dim currentImage As New FileInfo(draggedItem.Tag)
                 ' Dropping onto the folder the file already lives in is a no-op.
-                If targetNode.Tag <> currentImage.Directory.ToString Then
+                If New DirectoryInfo(targetNode.Tag).FullName <> currentImage.Directory.FullName Then
                     ' The target is passed as the tree path with forward slashes and a leading
                     ' slash, root node text included. A node path "Icons\Tools" becomes
                     ' "/Icons/Tools".
@@ -447,7 +457,7 @@ Partial Public Class frmContentManager
             For Each draggedItem In selectedItems
                 '-- Do not procede if the target is the same as the source
                 Dim currentIcon As New FileInfo(draggedItem.Tag)
-                If targetNode.Tag <> currentIcon.Directory.ToString Then
+                If New DirectoryInfo(targetNode.Tag).FullName <> currentIcon.Directory.FullName Then
                     Dim currentIconFile As New FileInfo(draggedItem.Tag)
                     ' Icons are moved by their path without the extension. For example,
                     ' "...\abc.ico" is passed as "...\abc".
