@@ -80,7 +80,7 @@ Partial Public Class frmCrafter
 
         ' Text shows only the folder name; Tag keeps the full path.
         Me.btnTargetCategory.Text = dirInfoTargetPath.Name
-        Me.btnTargetCategory.Tag = dirInfoTargetPath.FullName
+        Me.btnTargetCategory.Tag = dirInfoTargetPath.ToString
 
         'Refresh the color and texture collections
         refreshCollectionsControls()
