@@ -115,6 +115,7 @@ Partial Class frmLauncher
         Me.rtfLaunchCraft.EnableAutoDragDrop = True
         Me.rtfLaunchCraft.Location = New System.Drawing.Point(3, 103)
         Me.rtfLaunchCraft.Name = "rtfLaunchCraft"
+        Me.rtfLaunchCraft.AllowDrop = True
         Me.rtfLaunchCraft.ScrollBars = System.Windows.Forms.RichTextBoxScrollBars.None
         Me.rtfLaunchCraft.Size = New System.Drawing.Size(251, 156)
         Me.rtfLaunchCraft.TabIndex = 0
@@ -130,6 +131,7 @@ Partial Class frmLauncher
         Me.rtfLaunchImbue.EnableAutoDragDrop = True
         Me.rtfLaunchImbue.Location = New System.Drawing.Point(260, 103)
         Me.rtfLaunchImbue.Name = "rtfLaunchImbue"
+        Me.rtfLaunchImbue.AllowDrop = True
         Me.rtfLaunchImbue.ScrollBars = System.Windows.Forms.RichTextBoxScrollBars.None
         Me.rtfLaunchImbue.Size = New System.Drawing.Size(252, 156)
         Me.rtfLaunchImbue.TabIndex = 0
@@ -145,6 +147,7 @@ Partial Class frmLauncher
         Me.rtfLaunchEmbody.EnableAutoDragDrop = True
         Me.rtfLaunchEmbody.Location = New System.Drawing.Point(518, 103)
         Me.rtfLaunchEmbody.Name = "rtfLaunchEmbody"
+        Me.rtfLaunchEmbody.AllowDrop = True
         Me.rtfLaunchEmbody.ScrollBars = System.Windows.Forms.RichTextBoxScrollBars.None
         Me.rtfLaunchEmbody.Size = New System.Drawing.Size(253, 156)
         Me.rtfLaunchEmbody.TabIndex = 0
@@ -160,6 +163,7 @@ Partial Class frmLauncher
         Me.rtfCopyIcons.EnableAutoDragDrop = True
         Me.rtfCopyIcons.Location = New System.Drawing.Point(3, 265)
         Me.rtfCopyIcons.Name = "rtfCopyIcons"
+        Me.rtfCopyIcons.AllowDrop = True
         Me.rtfCopyIcons.ScrollBars = System.Windows.Forms.RichTextBoxScrollBars.None
         Me.rtfCopyIcons.Size = New System.Drawing.Size(251, 157)
         Me.rtfCopyIcons.TabIndex = 0

@@ -1,0 +1,26 @@
+Imports System.Reflection
+
+Public Class LauncherTests
+
+    <Fact>
+    Public Sub Folders_dropped_on_Imbue_become_the_Imbuers_targets_once_each()
+        TestEnv.Boot()
+        Dim a = TestEnv.NewTempFolder(), b = TestEnv.NewTempFolder()
+        Dim launcher As New frmLauncher
+        Try
+            ' The panel takes drops at all only when AllowDrop is on.
+            Assert.True(launcher.rtfLaunchImbue.AllowDrop)
+            Dim drop As New DragEventArgs(New DataObject(DataFormats.FileDrop, New String() {a, b, a}), 0, 0, 0, DragDropEffects.Link, DragDropEffects.None)
+            GetType(Control).GetMethod("OnDragDrop", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(launcher.rtfLaunchImbue, {drop})
+
+            ' The Launcher opens the application's own Imbuer window.
+            Dim Imbuer = Fenbelia.My.MyProject.Forms.frmImbuer
+            Assert.Equal({a, b}, Imbuer.ListOfTargets)
+            Assert.True(Imbuer.Visible)
+        Finally
+            Fenbelia.My.MyProject.Forms.frmImbuer.Dispose()
+            launcher.Dispose()
+        End Try
+    End Sub
+
+End Class
