@@ -159,6 +159,10 @@ Partial Public Class frmCrafter
             frmLauncher.Focus()
             Me.Dispose()
         Else
+            ' Under Mono Application.Exit raises this form's FormClosing again; only the first call exits.
+            Static Exiting As Boolean = False
+            If Exiting Then Exit Sub
+            Exiting = True
             Application.Exit()
             Exit Sub
         End If

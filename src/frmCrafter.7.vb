@@ -115,9 +115,6 @@ Partial Public Class frmCrafter
     If License.<lic:is_authenticated>.Value = "true" AndAlso IsNothing(LocallyCraftedImageData) = False AndAlso chkPublish.Checked = True AndAlso LoadedImageIsFromDistro = False Then
       Functions.UploadImage(LocallyCraftedImageData.fileName, LocallyCraftedImageData.xmlData, TransferrableFlags.Bitmap_and_data, True)
     End If
-    If License.<lic:is_authenticated>.Value = "true" AndAlso chkPublish.Checked = True Then
-      Functions.UploadIcon(LastCreatedIcon.FullPath, LastCreatedIcon.Data, TransferrableFlags.Bitmap_and_data, True)
-    End If
     Dim MedialibraryWasChanged As Boolean = True
     'This avoids the media library saving more than a D.A.T.A 
     If LastCreatedIcon.Data.<dbicons:name>.Value = txtImageName.Text Then
@@ -139,6 +136,9 @@ Partial Public Class frmCrafter
       LastCreatedIcon = New clsIcon(clsIcon.SourceTypes.FromOnScreenSelections, clsIcon.CreationTypes.LocalCraft, ProgramPaths.UserCreatedIcons, IconCategoryName, LoadedImageGUID,
                                     txtImageName.Text, txtItemTags.Text, Nothing, txtFolderToApply.Text, Nothing, Nothing, Nothing, Nothing)
       MedialibraryWasChanged = LastCreatedIcon.SuccessfullyAssigned
+      If License.<lic:is_authenticated>.Value = "true" AndAlso chkPublish.Checked = True Then
+        Functions.UploadIcon(LastCreatedIcon.FullPath, LastCreatedIcon.Data, TransferrableFlags.Bitmap_and_data, True)
+      End If
 
 
     End If
@@ -314,8 +314,7 @@ Partial Public Class frmCrafter
     If pic256SaveFileDialog.ShowDialog() = Windows.Forms.DialogResult.OK Then
       Dim SaveFileName As String = pic256SaveFileDialog.FileName
       Try
-        ' The copy never overwrites, so an existing target file also ends in this message.
-        ImageFileInfo.CopyTo(SaveFileName)
+        ImageFileInfo.CopyTo(SaveFileName, True)
       Catch ex As Exception
         MsgBox("Could not save the file! the target directory may be read-only.", MsgBoxStyle.Exclamation, "File copy error")
         Exit Sub

@@ -69,6 +69,7 @@ Module modEmbody
             BoundLabel = frmLauncher.LoadingStatus
         End If
         OnScreenSettings.Elements(xElementSources).Elements(xElementSelectedImage).Value = PreprocessSourceImage(OnScreenSettings.Elements(xElementSources).Elements(xElementSelectedImage).Value)
+        CancelOnScreenPreviewsUpdating = False ' left set by a Crafter closed earlier
         UpdateOnScreenPreviews(BoundProgressBar, BoundLabel, picPreview16, PreviewThumbnailSizes, False)
 
         Dim ImageName As String = OnScreenSettings.Elements(xElementSources).Elements(xElementSelectedImage).Value

@@ -38,6 +38,8 @@ Public Class CrafterTests
     Public Sub EmbodyCraftsAnIconFromThePictureAndSetsItOnItsFolder()
         Dim picture = NewPicture()
         SetSelections(picture, "Normal", "flat", "%none%", "%none%")
+        ' As a Crafter closed earlier in the session leaves it.
+        CancelOnScreenPreviewsUpdating = True
 
         EmbodyFromOnScreenSelections(False)
 

@@ -1,6 +1,6 @@
 ''' <summary>
 ''' Boots the program once in the test process, as its Startup does before any job: paths, databases, settings,
-''' then the collections.
+''' the user's folders, then the collections.
 ''' </summary>
 Friend Module TestEnv
     Private Booted As Boolean
@@ -9,6 +9,7 @@ Friend Module TestEnv
         If Booted Then Return
         Booted = True
         Vars.Boot()
+        PreReqsInstalledCheck(True)
         Functions.LoadEverythingFromCollectionsDirs()
     End Sub
 
