@@ -22,7 +22,7 @@ Module modRemoveIconFromFolder
             Dim fileremoved As Boolean = False
 
             Dim xNodesElementIconMatching As IEnumerable(Of XElement) = (From id_iconMatching In Databases.TrackingDB.Data.Elements(xElementMatching) _
-                                                                               Where CStr(id_iconMatching.Elements(xElementObjectPath).Value) = Dir)
+                                                                               Where CStr(id_iconMatching.Elements(xElementObjectPath).Value).Replace("/", "\") = CStr(Dir).Replace("/", "\"))
 
             If xNodesElementIconMatching.Count > 0 Then
                 For Each toDelete As XElement In xNodesElementIconMatching

@@ -38,6 +38,18 @@ Public Class IconAssignmentTests
     End Sub
 
     <Fact>
+    Public Sub RemoveFindsAnEntryRecordedInTheOtherPathForm()
+        ' Embody and the Crafter record the folder as Mono's FileInfo gives it; the command line gives the Windows form.
+        Dim folder = TestEnv.NewTempFolder()
+        Dim guid = clsGenericFunctions.GenerateUniqId()
+        Functions.SetIconToFSobject(NewIcon(TestEnv.NewTempFolder(), guid & ".ico"), folder.Replace("\", "/"), Functions.IconAssignationTypes.LocallyCrafted)
+
+        RemoveIconFromFolder({folder.Replace("/", "\")})
+        Assert.False(File.Exists(folder & "\" & guid & ".ico"))
+        Assert.Equal(0, TrackedEntries(folder.Replace("\", "/")))
+    End Sub
+
+    <Fact>
     Public Sub SettingAgainReplacesThePreviousCopy()
         Dim folder = TestEnv.NewTempFolder(), library = TestEnv.NewTempFolder()
         Dim first = NewIcon(library, clsGenericFunctions.GenerateUniqId() & ".ico")

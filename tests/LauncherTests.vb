@@ -23,4 +23,10 @@ Public Class LauncherTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub Manual_button_opens_a_help_file_shipped_beside_the_program()
+        TestEnv.Boot()
+        Assert.True(File.Exists(ProgramPaths.HelpFile))
+    End Sub
+
 End Class

@@ -50,6 +50,10 @@ Namespace My
                 With My.Settings
                     .Reset()
                     .Reload()
+                    ' Under Mono Reset restores nothing, so each setting is given its default value here.
+                    For Each Setting As System.Configuration.SettingsProperty In .Properties
+                        .Item(Setting.Name) = New System.Configuration.SettingsPropertyValue(Setting).PropertyValue
+                    Next
                     .Save()
                 End With
             End If
