@@ -567,7 +567,9 @@ Partial Module Functions
             Return Target1
         End If
 
-        ' A failed download throws to the caller, and no path is returned.
+        ' A failed download throws to the caller, and no path is returned. DownloadFile creates a missing
+        ' target folder under .NET but not under Mono.
+        System.IO.Directory.CreateDirectory(TargetFolder)
         My.Computer.Network.DownloadFile(Source1, Target1)
 
         Return Target1

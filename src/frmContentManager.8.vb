@@ -377,9 +377,8 @@ Partial Public Class frmContentManager
             e.CancelEdit = True
             Return
         End If
-        ' Relies on exactly one selected item, which the F2 handler requires before starting an
-        ' edit.
-        Dim lviToRename As ListViewItem = sender.SelectedItems(0)
+        ' The edited item comes from the event: the edit may end with the item unselected.
+        Dim lviToRename As ListViewItem = sender.Items(e.Item)
         ' Cancelling the edit on failure keeps the old label, so the list matches the stored name.
         If (Not RenameRemoteItem(RemoteMaintenanceTypes.Images, lviToRename.ImageKey, e.Label)) Then
             e.CancelEdit = True
@@ -426,8 +425,7 @@ Partial Public Class frmContentManager
             e.CancelEdit = True
             Return
         End If
-        ' Same single-selection reliance as the image rename.
-        Dim lviToRename As ListViewItem = sender.SelectedItems(0)
+        Dim lviToRename As ListViewItem = sender.Items(e.Item)
         If (Not RenameRemoteItem(RemoteMaintenanceTypes.Icons, lviToRename.ImageKey, e.Label)) Then
             e.CancelEdit = True
         End If

@@ -1,5 +1,6 @@
 Imports <xmlns:img="http://Fenbelia_DBtables_Images">
 Imports <xmlns:ico="http://Fenbelia_DBtables_Icons">
+Imports <xmlns:os="http://FenbeliaOnScreenSettings">
 
 ''' <summary>
 ''' Upload, sync and the Content Manager's remote item actions against the server stand-in that test.sh starts, under
@@ -49,7 +50,8 @@ Public Class ServerSyncTests
         Assert.Equal(ImageGuid, RemoteImage.<img:image_guid>.Value)
         Assert.Equal(Category, RemoteImage.<img:category>.Value)
         Assert.NotEqual("", RemoteImage.<img:if_locally_crafted_data>.<img:publishing_date>.Value)
-        Assert.Equal("Projects", Remote(RemoteMaintenanceTypes.Icons, Category).Single.<ico:name>.Value)
+        ' "%" is the program's "all" for categories too, as the local tabs ask (this account holds the one icon).
+        Assert.Equal("Projects", Remote(RemoteMaintenanceTypes.Icons, "%").Single.<ico:name>.Value)
 
         Assert.True(SyncDown(RemoteMaintenanceTypes.Images))
         Assert.True(SyncDown(RemoteMaintenanceTypes.Icons))
@@ -66,10 +68,18 @@ Public Class ServerSyncTests
         Dim NewCategory = Category & "\Moved"
         For Each Kind In {RemoteMaintenanceTypes.Images, RemoteMaintenanceTypes.Icons}
             Dim ItemGuid = Upload(Kind, "Old name")
-            ' The catalog that the Content Manager's functions act on, as its remote tabs load it.
-            Remote(Kind, Category)
+            ' The remote tab as the Content Manager loads it: the catalog its functions act on, the list and thumbnails.
+            If Directory.Exists(ProgramPaths.ContentManagerThumbnailsRoot) Then Directory.Delete(ProgramPaths.ContentManagerThumbnailsRoot, True)
+            RemoteImagesData.CurrentCategory = Category
+            RemoteIconsData.CurrentCategory = Category
+            CallManager(Manager, "ReLoadCurrentRemoteCategory", Kind)
+            Dim List = If(Kind = RemoteMaintenanceTypes.Images, Manager.lstRemoteImages, Manager.lstRemoteIcons)
+            Assert.True(File.Exists(If(Kind = RemoteMaintenanceTypes.Images, ProgramPaths.ContentManagerOnlineImageThumbnailsPath & "\" & ItemGuid & ".png",
+                                       ProgramPaths.ContentManagerOnlineIconThumbnailsPath & "\" & ItemGuid & ".ico.png")))
 
-            Assert.True(CallManager(Manager, "RenameRemoteItem", Kind, ItemGuid, "New name"))
+            ' A rename whose edit ends with the item unselected.
+            List.SelectedItems.Clear()
+            CallManager(Manager, List.Name & "_AfterLabelEdit", List, New LabelEditEventArgs(0, "New name"))
             Assert.Equal("New name", Remote(Kind, Category).Single.Elements.Single(Function(e) e.Name.LocalName = "name").Value)
 
             Assert.True(CallManager(Manager, "MoveRemoteItem", Kind, ItemGuid, NewCategory))
@@ -101,6 +111,38 @@ Public Class ServerSyncTests
             Assert.Equal({"Pleaase confirm sync", "Pleaase confirm sync", "Sync Analysis finished", "Sync Analysis finished"}, Dialogs.Titles)
         Next
         Manager.Dispose()
+    End Sub
+
+    <Fact>
+    Public Sub Crafters_Apply_with_Upload_sends_the_new_icon_and_sets_it()
+        Dim Folder = TestEnv.NewTempFolder()
+        Dim Picture = Path.Combine(Folder, "Harbour.png")
+        Using Bitmap As New Bitmap(64, 48)
+            Graphics.FromImage(Bitmap).Clear(Color.SteelBlue)
+            Bitmap.Save(Picture, Imaging.ImageFormat.Png)
+        End Using
+        ' As /craft sets them: the picture and its folder, the Apply target.
+        OnScreenSettings.<os:sources>.<os:selected_image>.Value = Picture
+        OnScreenSettings.<os:sources>.<os:selected_folder>.Value = Folder
+        ' The style pictures the Crafter shows, which the program builds at its start.
+        BuildAllThumbnails(New clsProgressController(clsProgressController.TargetTypes.Splash))
+        Dim Crafter As New frmCrafter
+        Try
+            Crafter.Show()
+            Crafter.btnTargetCategory.Tag = ProgramPaths.UserCreatedIcons & Category
+            Crafter.chkPublish.Checked = True
+            Crafter.btnApply.PerformClick()
+        Finally
+            Crafter.Dispose()
+            Fenbelia.My.MyProject.Forms.frmLauncher.Dispose()
+        End Try
+
+        Dim Sent = Remote(RemoteMaintenanceTypes.Icons, Category).Single
+        Guids.Add(Sent.<ico:icon_guid>.Value)
+        Guids.Add(Remote(RemoteMaintenanceTypes.Images, Category).Single.<img:image_guid>.Value)
+        Assert.Equal("Harbour", Sent.<ico:name>.Value)
+        Assert.Equal(Sent.<ico:icon_guid>.Value & ".ico", Functions.GetIconFileAssignedToPath(Folder))
+        Assert.Empty(Dialogs.Titles)
     End Sub
 
     ''' <summary>Uploads a new item of this account with the program's upload function; returns its guid.</summary>

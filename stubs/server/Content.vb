@@ -69,10 +69,10 @@ Module Content
             Answer.Add(New XElement(CatalogNs + "categories", Owned.Select(Function(i) Field(i, Kind, "category")).Where(Function(c) c.Trim("\"c) <> "").Distinct _
                                                                    .Select(Function(c) New XElement(CatalogNs + "category", c))))
         ElseIf Query("mode") = "render_data" Then
-            ' The records of one category (none: all) and one computer ("%": all), in the catalog's namespace.
+            ' The records of one category and one computer (none or "%": all), in the catalog's namespace.
             Dim Data As New XElement(CatalogNs + (Kind & "s_data"))
             For Each Owner In Owned
-                If Query("category") IsNot Nothing AndAlso Field(Owner, Kind, "category").Trim("\"c) <> Query("category").Trim("\"c) Then Continue For
+                If Query("category") IsNot Nothing AndAlso Query("category") <> "%" AndAlso Field(Owner, Kind, "category").Trim("\"c) <> Query("category").Trim("\"c) Then Continue For
                 If Query("computer") IsNot Nothing AndAlso Query("computer") <> "%" AndAlso Owner.@computer <> Query("computer") Then Continue For
                 Data.Add(XElement.Parse(Record(Owner).ToString.Replace(Ns.NamespaceName, CatalogNs.NamespaceName)))
             Next
