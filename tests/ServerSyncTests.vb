@@ -66,12 +66,12 @@ Public Class ServerSyncTests
     Public Sub Content_Manager_renames_moves_and_deletes_remote_items()
         Dim Manager As New frmContentManager
         Dim NewCategory = Category & "\Moved"
+        If Directory.Exists(ProgramPaths.ContentManagerThumbnailsRoot) Then Directory.Delete(ProgramPaths.ContentManagerThumbnailsRoot, True)
+        RemoteImagesData.CurrentCategory = Category
+        RemoteIconsData.CurrentCategory = Category
         For Each Kind In {RemoteMaintenanceTypes.Images, RemoteMaintenanceTypes.Icons}
             Dim ItemGuid = Upload(Kind, "Old name")
             ' The remote tab as the Content Manager loads it: the catalog its functions act on, the list and thumbnails.
-            If Directory.Exists(ProgramPaths.ContentManagerThumbnailsRoot) Then Directory.Delete(ProgramPaths.ContentManagerThumbnailsRoot, True)
-            RemoteImagesData.CurrentCategory = Category
-            RemoteIconsData.CurrentCategory = Category
             CallManager(Manager, "ReLoadCurrentRemoteCategory", Kind)
             Dim List = If(Kind = RemoteMaintenanceTypes.Images, Manager.lstRemoteImages, Manager.lstRemoteIcons)
             Assert.True(File.Exists(If(Kind = RemoteMaintenanceTypes.Images, ProgramPaths.ContentManagerOnlineImageThumbnailsPath & "\" & ItemGuid & ".png",
