@@ -385,9 +385,9 @@ Partial Module Functions
                 ' A comma-free idx holds only the account level.
                 If text_content.IndexOf(",") < 0 Then
                     If Vars.License.Elements(XAccountLevel).Value <= text_content Then
-                        If Not Vars.DownloadedCollectionsNeedingMigration.Contains(id_collection) Then
+                        Dim Pack As String = DBidxFile.FullName + " := <id_collection>," + text_content + ",<last_update>," + id_collection
+                        If Not Vars.DownloadedCollectionsNeedingMigration.Contains(Pack) Then
                             ' This will happen if the server-sided database is still using old databases
-                            Dim Pack As String = DBidxFile.FullName + " := <id_collection>," + text_content + ",<last_update>," + id_collection
                             ' For example, level "2" in folder "...\123" gives
                             ' "...\123\database.idx := <id_collection>,2,<last_update>,123".
                             Vars.DownloadedCollectionsNeedingMigration.Add(Pack)
