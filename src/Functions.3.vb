@@ -1,4 +1,5 @@
 Imports System.IO
+Imports System.Text.RegularExpressions
 
 Partial Module Functions
 
@@ -392,10 +393,10 @@ Partial Module Functions
                 ' short-circuit: Contains would still be called on Nothing and would throw.
                 If FolderTextureOnlyForTemplates = vbNullString Then FolderTextureOnlyForTemplates = ""
 
-                ' An empty list applies the texture to every template. Otherwise Contains is a
-                ' plain substring test on the template name, so "Blue" also matches a list holding
+                ' An empty list applies the texture to every template. Otherwise the template name
+                ' must appear as a whole name, so "Blue" does not match a list holding only
                 ' "DarkBlue".
-                If FolderTextureOnlyForTemplates = "" Or FolderTextureOnlyForTemplates.Contains(FolderOnly4Templates) Then
+                If FolderTextureOnlyForTemplates = "" Or Regex.IsMatch(FolderTextureOnlyForTemplates, "(?<!\w)" & Regex.Escape(FolderOnly4Templates) & "(?!\w)") Then
 
                     For Each ImageSizesPart As String In distro_os_sizes
 
