@@ -60,6 +60,7 @@ Partial Module Functions
         Try : returnValue = ImageMagick.Convert(params) : Catch ex As Exception : MsgBox(ex.ToString) : End : End Try
 
         Dim BestFileName As String = GetBestExtractedImageFromSet(extractor_file_path)
+        If BestFileName = "" Then Return ProgramPaths.HTMLhelpersRoot & "\Common\broken_image.png"
         ' This file lies in the temp folder under the session prefix. A CleanUpTempFiles call that
         ' does not name it as the exclusion deletes it.
         Return TargetDir & "\" & BestFileName
@@ -133,6 +134,7 @@ Partial Module Functions
         Try : returnValue = ImageMagick.Convert(params) : Catch ex As Exception : MsgBox(ex.ToString) : End : End Try
 
         Dim BestFileName As String = GetBestExtractedImageFromSet(extractor_file_path)
+        If BestFileName = "" Then Return Nothing
         Dim TempFile As New IO.FileInfo(TempDir & "\" & BestFileName)
         TempFile.CopyTo(target_icon_file.FullName)
         Return target_icon_file.FullName
@@ -142,10 +144,10 @@ Partial Module Functions
         Dim extractor_file As New IO.FileInfo(FileNameToAnalyze)
 
         ' ImageMagick writes each frame of a multi-image icon as name-0.png, name-1.png and so on,
-        ' and a single frame under the name itself; the wildcard after the base name gathers both
-        ' forms.
-        Dim extracted_files As IO.FileInfo() = extractor_file.Directory.GetFiles(extractor_file.Name.Replace(extractor_file.Extension, "") & "*" & extractor_file.Extension)
-        If extracted_files.Length = 1 Then
+        ' and a single frame under the name itself; the wildcard after the base name and dash
+        ' gathers the numbered frames, and the bare name is used when there are none.
+        Dim extracted_files As IO.FileInfo() = extractor_file.Directory.GetFiles(extractor_file.Name.Replace(extractor_file.Extension, "") & "-*" & extractor_file.Extension)
+        If extracted_files.Length = 0 AndAlso extractor_file.Exists Then
             Return extractor_file.Name
         End If
 
@@ -168,6 +170,7 @@ Partial Module Functions
                 max_file_length = ExtractorFile.Length
                 best_image = extracted_extractor_thumbnail.Name
             End If
+            extractor_image.Dispose()
         Next
         ' Returns "" when no file matched the pattern.
         Return best_image
