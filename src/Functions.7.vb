@@ -18,10 +18,12 @@ Partial Module Functions
         dlg.TextBox1.Text = InnerText
 
         ' Only warnings change the icon; errors keep the form's existing icon and picture.
-        If IconType = ErrorDialogIconTypes.WarningIcon Then dlg.Icon = My.Resources.Gnome_Dialog_Warning_64 : dlg.PictureBox1.Image = My.Resources.GnomeDialogError64
+        If IconType = ErrorDialogIconTypes.WarningIcon Then dlg.Icon = My.Resources.Gnome_Dialog_Warning_64 : dlg.PictureBox1.Image = My.Resources.GnomeDialogWarning64
 
         ' Modal, so this blocks until the dialog closes.
-        Return dlg.ShowDialog
+        Dim result = dlg.ShowDialog
+        dlg.Dispose()
+        Return result
     End Function
 
     Public Enum ErrorDialogIconTypes As Integer
