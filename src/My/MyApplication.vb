@@ -437,11 +437,10 @@ Namespace My
                 ' the queries still read it.
                 Dim purgeFromCollections As New List(Of String)
                 For Each delendaFolder In delendaFolders
-                    ' Like treats [ ? # and * in the folder path as pattern characters. Under the
-                    ' default binary compare, matching is case-sensitive.
+                    ' Entries are matched by the folder path as a literal prefix, ignoring case.
                     Dim tmpList As IEnumerable(Of KeyValuePair(Of String, String)) = From items As KeyValuePair(Of String, String)
                                                                                      In ItemObjectCollections.Items
-                                                                                     Where (items.Value Like delendaFolder.FullName & "*")
+                                                                                     Where (items.Value IsNot Nothing AndAlso items.Value.StartsWith(delendaFolder.FullName, StringComparison.OrdinalIgnoreCase))
                                                                                      Select items
                     For Each thing In tmpList
                         purgeFromCollections.Add(thing.Key)
