@@ -234,6 +234,7 @@ Module Vars
             Dim Lines = mBuf.Split(vbNewLine)
             For Each Line In Lines
                 Dim Fields = Line.Split(Chr(9))
+                If Fields.Length < 2 Then Continue For
                 Dim Key = Fields(0).Trim
                 Dim Value = Fields(1).Trim
                 ItemObjectCollections.Items.Add(Key, Value)

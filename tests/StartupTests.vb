@@ -34,4 +34,22 @@ Public Class StartupTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub A_collections_cache_saved_with_no_items_loads_again()
+        TestEnv.Boot()
+        Dim kept As New Dictionary(Of String, String)(ItemObjectCollections.Items)
+        Try
+            ItemObjectCollections.Clear()
+            ItemObjectCollections.SaveToCache()
+            Assert.True(ItemObjectCollections.LoadFromCache())
+            Assert.Empty(ItemObjectCollections.Items)
+        Finally
+            ItemObjectCollections.Clear()
+            For Each item In kept
+                ItemObjectCollections.Items.Add(item.Key, item.Value)
+            Next
+            ItemObjectCollections.SaveToCache()
+        End Try
+    End Sub
+
 End Class
