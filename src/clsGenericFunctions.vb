@@ -24,6 +24,7 @@ Public Class clsGenericFunctions
         ' keep the icon's own size.
         Handle = LoadImage(0, IconFile, &H1, 0, 0, &H10)
         Dim Return_Bitmap As Bitmap = Bitmap.FromHicon(Handle)
+        DestroyIcon(Handle)
         Return Return_Bitmap
     End Function
 
@@ -168,4 +169,6 @@ Public Class clsGenericFunctions
                   ByVal type As Integer, ByVal width As Integer, _
                   ByVal height As Integer, ByVal load As Integer) _
         As IntPtr
+
+    Private Declare Function DestroyIcon Lib "user32.dll" (ByVal hIcon As IntPtr) As Boolean
 End Class
