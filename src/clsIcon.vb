@@ -170,7 +170,9 @@ Public Class clsIcon
                 Dim fi3 As IO.FileInfo : fi3 = New IO.FileInfo(sourceIcoFileToBeCopied)
                 ' The copy is also named by GUID. CopyTo throws if a file with that name already
                 ' exists.
-                fi3.CopyTo(TargetDir & "\" & tmpIconGUID & ".ico")
+                Dim tmpIcoPath As String = TargetDir & "\" & tmpIconGUID & ".ico"
+                fi3.CopyTo(tmpIcoPath)
+                Me.FullPath = tmpIcoPath
 
         End Select
 
