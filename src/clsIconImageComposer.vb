@@ -103,6 +103,7 @@ Public Class clsIconImageComposer
         Dim destinationSize As New System.Drawing.Size
         If targetDimensions = Nothing Then
             destinationSize = thumbNailSize
+            targetDimensions = thumbNailSize
         Else
             destinationSize = targetDimensions
         End If
@@ -168,6 +169,12 @@ Public Class clsIconImageComposer
                     aParams(AParamsLastPos) = tempFile
                     AParamsLastPos = AParamsLastPos + 1
                     ImgFactoryStackDepth = ImgFactoryStackDepth + 1
+
+                    If ImgFactoryStackDepth > 1 Then
+                        ReDim Preserve aParams(AParamsLastPos)
+                        aParams(AParamsLastPos) = "-composite"
+                        AParamsLastPos = AParamsLastPos + 1
+                    End If
 
 
                 Next
@@ -1190,7 +1197,9 @@ Public Class clsIconImageComposer
         bimg.Load(BodyLayerFile)
         Dim bigText As System.Drawing.Size = bimg.Size
 
+        bimg.Image.Dispose()
         bimg.Image = Nothing
+        bimg.Dispose()
         bimg = Nothing
 
         ' Each ";" part becomes one separate convert argument after "-size WxH". The commands
