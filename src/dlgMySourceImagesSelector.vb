@@ -148,7 +148,10 @@ Partial Public Class dlgMySourceImagesSelector
         With Me.splitCollectionNav
             ' Re-applies the saved distance on every resize, so the tree panel keeps its width
             ' instead of scaling with the window.
-            .SplitterDistance = My.Settings.dlgMySourceImagesSelectorSplitterX
+            Dim maxDistance As Integer = If(.Orientation = Orientation.Vertical, .Width, .Height) - .Panel2MinSize - .SplitterWidth
+            If maxDistance >= .Panel1MinSize Then
+                .SplitterDistance = Math.Max(.Panel1MinSize, Math.Min(My.Settings.dlgMySourceImagesSelectorSplitterX, maxDistance))
+            End If
         End With
 
     End Sub
@@ -442,7 +445,7 @@ Partial Public Class dlgMySourceImagesSelector
                 Dim latest_available_version As String = Vars.VersionNumberGotFromWebBrowsers.ToString
                 ' Empty means no page has supplied a version number yet.
                 If latest_available_version <> "" Then 'check for null data
-                    If CLng(latest_available_version.ToString.Replace(".", "")) > CLng(current_installation_version.ToString.Replace(".", "")) Then
+                    If New Version(latest_available_version.Trim()) > New Version(current_installation_version) Then
 
                         'store last update check datetime
                         Vars.OnScreenSettings.Elements(settings_xmlns.GetName("system")).Elements(settings_xmlns.GetName("last_updates_check")).Value = Now.ToString
