@@ -19,8 +19,8 @@ Partial Public Class frmContentManager
         'Move the new item:
         Dim OriginalICO As New FileInfo(FullPath)
         ' The catalogue key is the file name without its extension, e.g. "abc.ico" becomes "abc".
-        ' Replace removes every occurrence of the extension text in the name.
-        Dim NewItemname As String = OriginalICO.Name.ToString.Replace(OriginalICO.Extension.ToString, "")
+        ' Only the final extension is removed from the name.
+        Dim NewItemname As String = Path.GetFileNameWithoutExtension(OriginalICO.Name.ToString)
         Dim DestDirInfo As DirectoryInfo
 
         If itemType = ItemTypes.Image Then
@@ -191,9 +191,9 @@ Partial Public Class frmContentManager
 
         Dim DirInfo As New DirectoryInfo(IIf(itemType = ItemTypes.Image, Vars.ProgramPaths.UserCreatedImages, Vars.ProgramPaths.UserCreatedIcons))
         ' This turns a tree path into a path relative to the root. For example, "Icons\Cats"
-        ' becomes "\Cats", then "Cats". Replace removes every occurrence of the root folder's
-        ' name, not just the leading one.
-        FullPath = FullPath.Replace(DirInfo.Name, "").Trim("\"c)
+        ' becomes "\Cats", then "Cats". Only the leading occurrence of the root folder's
+        ' name is removed.
+        FullPath = If(FullPath.TrimStart("\"c).StartsWith(DirInfo.Name), FullPath.TrimStart("\"c).Substring(DirInfo.Name.Length), FullPath).Trim("\"c)
         If FullPath = "" Or FullPath = "\" Then
             MsgBox("You can't delete the root node!", MsgBoxStyle.Exclamation + MsgBoxStyle.OkOnly, "Access denied")
             Return False
@@ -211,8 +211,8 @@ Partial Public Class frmContentManager
         ' Icon categories are listed by *.ico only, because MoveItem carries each icon's .png
         ' companion along with it.
         Dim FileMask As Object = IIf(itemType = ItemTypes.Image, "*", "*.ico")
-        ' GetFiles lists only this folder's own files, so items in subcategories are not moved.
-        Dim Items() As FileInfo = TargetDir.GetFiles(FileMask)
+        ' GetFiles lists this folder's files and those of its subcategories, so all are moved.
+        Dim Items() As FileInfo = TargetDir.GetFiles(CStr(FileMask), SearchOption.AllDirectories)
 
         'List of items that fail to move:
         UnmovedItems = New List(Of String)
@@ -250,6 +250,9 @@ Partial Public Class frmContentManager
             ' Delete without the recursive flag throws if the folder still holds anything, such as
             ' subfolders or files not matched by the mask. The catch reports this and the method
             ' still returns True.
+            For Each SubDir In TargetDir.GetDirectories("*", SearchOption.AllDirectories).OrderByDescending(Function(d) d.FullName.Length)
+                SubDir.Delete()
+            Next
             TargetDir.Delete()
         Catch ex As Exception
             MsgBox("Couldn't delete directory '" & Chr(13) + Chr(10) & TargetDir.FullName & "'. Please delete it manually.", MsgBoxStyle.Exclamation + MsgBoxStyle.OkOnly, "Error deleting directory")
