@@ -101,7 +101,7 @@ Partial Public Class frmContentManager
             dlgWarning.PictureBox1.Image = My.Resources.GnomeDialogWarning64
             dlgWarning.Label1.Text = "The server responded with a warning or an error instead of the items catalog. " _
                                  & "Please copy the contents of the textbox below and paste it in a request for assistance at our support forum."
-            dlgWarning.TextBox1.Text = "Received message:" & vbCrLf & vbCrLf & returnedCatalog.Elements(xnMessage).Value.Trim
+            dlgWarning.TextBox1.Text = "Received message:" & vbCrLf & vbCrLf & Trim(returnedCatalog.Elements(xnMessage).Value)
             dlgWarning.ShowDialog()
             Exit Sub
         End If
@@ -252,7 +252,7 @@ Partial Public Class frmContentManager
             dlgWarning.PictureBox1.Image = My.Resources.GnomeDialogWarning64
             dlgWarning.Label1.Text = "The server responded with a warning or an error instead of the items catalog. " _
                                  & "Please copy the contents of the textbox below and paste it in a request for assistance at our support forum."
-            dlgWarning.TextBox1.Text = "Received message:" & vbCrLf & vbCrLf & returnedCatalog.Elements(xnMessage).Value.Trim
+            dlgWarning.TextBox1.Text = "Received message:" & vbCrLf & vbCrLf & Trim(returnedCatalog.Elements(xnMessage).Value)
             dlgWarning.ShowDialog()
             Return False
         End If
@@ -300,9 +300,9 @@ Partial Public Class frmContentManager
         End If
 
         ' Example: FullPath "\Animals\Birds", OldName "Birds" and NewName "Fowl" give
-        ' "\Animals\Fowl". Every occurrence of "\" & OldName is replaced, so a parent segment with
-        ' the same name changes too.
-        Dim strNewCategoryName As String = FullPath.Replace("\" & OldName, "\" & NewName)
+        ' "\Animals\Fowl". Only the last segment is replaced, so parent segments keep their
+        ' names.
+        Dim strNewCategoryName As String = FullPath.Substring(0, FullPath.LastIndexOf("\") + 1) & NewName
         For Each itmImage As XElement In xeImages
             Dim strItemGUID As String = ""
             If MaintenanceType = RemoteMaintenanceTypes.Images Then
@@ -384,7 +384,7 @@ Partial Public Class frmContentManager
             dlgWarning.PictureBox1.Image = My.Resources.GnomeDialogWarning64
             dlgWarning.Label1.Text = "The server responded with a warning or an error instead of the items catalog. " _
                                  & "Please copy the contents of the textbox below and paste it in a request for assistance at our support forum."
-            dlgWarning.TextBox1.Text = "Received message:" & vbCrLf & vbCrLf & returnedCatalog.Elements(xnMessage).Value.Trim
+            dlgWarning.TextBox1.Text = "Received message:" & vbCrLf & vbCrLf & Trim(returnedCatalog.Elements(xnMessage).Value)
             dlgWarning.ShowDialog()
             Return False
         End If
@@ -469,7 +469,7 @@ Partial Public Class frmContentManager
             dlgWarning.PictureBox1.Image = My.Resources.GnomeDialogWarning64
             dlgWarning.Label1.Text = "The server responded with a warning or an error instead of the items catalog. " _
                                  & "Please copy the contents of the textbox below and paste it in a request for assistance at our support forum."
-            dlgWarning.TextBox1.Text = "Received message:" & vbCrLf & vbCrLf & returnedCatalog.Elements(xnMessage).Value.Trim
+            dlgWarning.TextBox1.Text = "Received message:" & vbCrLf & vbCrLf & Trim(returnedCatalog.Elements(xnMessage).Value)
             dlgWarning.ShowDialog()
             Return False
         End If
