@@ -14,11 +14,11 @@ Partial Public Class frmContentManager
 
     Private Sub treeImages_BeforeSelect(ByVal sender As Object, ByVal e As System.Windows.Forms.TreeViewCancelEventArgs) Handles treeImages.BeforeSelect
 
-        ' In BeforeSelect, SelectedNode is still the node being left, not e.Node. The check
-        ' therefore tests the current folder, and leaving is refused while that folder is missing.
-        If sender.SelectedNode Is Nothing Then Exit Sub
+        ' In BeforeSelect, SelectedNode is still the node being left, and e.Node is the node being
+        ' chosen. The check tests the chosen folder, and selecting it is refused while it is missing.
+        If e.Node Is Nothing Then Exit Sub
 
-        Dim SelectedPath As Object = treeImages.SelectedNode.Tag
+        Dim SelectedPath As Object = e.Node.Tag
         Dim SelectedFolder As New DirectoryInfo(SelectedPath)
 
         If Not SelectedFolder.Exists Then
@@ -37,6 +37,7 @@ Partial Public Class frmContentManager
 
         ' AfterSelect colours the chosen node by hand, so the node being left is reset here so
         ' that only one node looks selected.
+        If sender.SelectedNode Is Nothing Then Exit Sub
         sender.SelectedNode.BackColor = System.Drawing.Color.Transparent
         sender.SelectedNode.ForeColor = System.Drawing.SystemColors.ControlText
 
@@ -85,6 +86,7 @@ Partial Public Class frmContentManager
                       MsgBoxStyle.Exclamation, "Error creating directory")
                 ' Without the thumbnail folder, no previews can be made, so the form is closed.
                 Me.Close()
+                Exit Sub
             End Try
 
         End If
@@ -191,7 +193,7 @@ Partial Public Class frmContentManager
                             'different category (so, not syncronized)
                             .BackColor = Color.Yellow
                             ' Backslashes become slashes only for display in the tooltip.
-                            Dim tempContentPlace As String = resultContentV2.Replace("\", "/")
+                            Dim tempContentPlace As String = If(resultContentV2, "").Replace("\", "/")
                             ' In VB, comparing a string with = Nothing is also true for an empty
                             ' string, so an empty category is shown as the collection root.
                             If tempContentPlace = Nothing Then tempContentPlace = "the root of the collection"
@@ -317,39 +319,44 @@ Partial Public Class frmContentManager
 
                 ' The thumbnail is drawn from the copy, and Using releases that file once the
                 ' thumbnail is built.
-                Using tempImage As New Bitmap(TempImageFile.FullName)
+                Try
+                    Using tempImage As New Bitmap(TempImageFile.FullName)
 
-                    Dim tempImageScaled As New Bitmap(96, 96)
-                    Using g As Graphics = Graphics.FromImage(tempImageScaled)
+                        Dim tempImageScaled As New Bitmap(96, 96)
+                        Using g As Graphics = Graphics.FromImage(tempImageScaled)
 
-                        g.InterpolationMode = System.Drawing.Drawing2D.InterpolationMode.HighQualityBicubic
+                            g.InterpolationMode = System.Drawing.Drawing2D.InterpolationMode.HighQualityBicubic
 
-                        'crop image to fit 1:1 aspect ratio----------------------
+                            'crop image to fit 1:1 aspect ratio----------------------
 
-                        Dim targetAspectRatio As Single = tempImage.Width / tempImage.Height
+                            Dim targetAspectRatio As Single = tempImage.Width / tempImage.Height
 
-                        Dim targetWidth As Integer = 96
-                        Dim targetX As Integer = 0
+                            Dim targetWidth As Integer = 96
+                            Dim targetX As Integer = 0
 
-                        If targetAspectRatio = 1 Then
-                        Else
-                            targetWidth = targetAspectRatio * 96
-                            targetX = (96 - targetWidth) / 2
-                        End If
+                            If targetAspectRatio = 1 Then
+                            Else
+                                targetWidth = targetAspectRatio * 96
+                                targetX = (96 - targetWidth) / 2
+                            End If
 
-                        '--------------------------------------------------------
+                            '--------------------------------------------------------
 
 
-                        g.DrawImage(tempImage,
-                             New Rectangle(targetX, 0, targetWidth, 96),
-                             New Rectangle(0, 0, tempImage.Width, tempImage.Height), GraphicsUnit.Pixel)
+                            g.DrawImage(tempImage,
+                                 New Rectangle(targetX, 0, targetWidth, 96),
+                                 New Rectangle(0, 0, tempImage.Width, tempImage.Height), GraphicsUnit.Pixel)
 
-                        ' The key is the full source path, the same value set as ImageKey on the
-                        ' list item, which is how the item finds its thumbnail.
-                        lstimagePreviews.Images.Add(SourceFile.FullName.ToString(), tempImageScaled)
+                            ' The key is the full source path, the same value set as ImageKey on the
+                            ' list item, which is how the item finds its thumbnail.
+                            lstimagePreviews.Images.Add(SourceFile.FullName.ToString(), tempImageScaled)
 
+                        End Using
                     End Using
-                End Using
+                Catch ex As Exception
+                    ' A file that can't be read as a bitmap gets no thumbnail; the rest of the folder
+                    ' is still listed.
+                End Try
             End If
         Next
 
