@@ -37,6 +37,7 @@ Partial Public Class frmContentManager
     End Sub
 
     Private Sub treeIcons_KeyUp(sender As Object, e As KeyEventArgs) Handles treeIcons.KeyUp
+        If treeIcons.SelectedNode Is Nothing Then Exit Sub
         If e.KeyCode = Keys.Delete Then
             Dim i = treeIcons.SelectedNode
             ' Only leaf categories can be deleted.
@@ -361,6 +362,7 @@ Partial Public Class frmContentManager
         For Each entry In EntriesQuery
             entry.Elements(obj_path).Value = FolderBrowserDialog.SelectedPath
         Next
+        entryRow.Elements(obj_path).Value = FolderBrowserDialog.SelectedPath
 
         Databases.TrackingDB.Save()
 
