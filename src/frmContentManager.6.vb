@@ -181,9 +181,12 @@ TryGetRemoteCatalog:
         Try
             webRequest = WebRequest.Create(remoteImportURL)
             webResponse = webRequest.GetResponse()
-            Dim srdr As StreamReader = New StreamReader(webResponse.GetResponseStream())
-            tmpResponseText = srdr.ReadToEnd()
-            srdr.Close()
+            Using webResponse
+                Using srdr As StreamReader = New StreamReader(webResponse.GetResponseStream())
+                    tmpResponseText = srdr.ReadToEnd()
+                    srdr.Close()
+                End Using
+            End Using
         Catch ex As Exception
             Dim ProgressBoxResult As MsgBoxResult = MsgBox("Can't get access to fenbelia's Content Management server script!" & vbNewLine & vbNewLine & _
                                                            "Please wait a few seconds and try again. If the problem persists, please visit our support forum and open a request for assistance." & vbNewLine & vbNewLine & _
