@@ -21,7 +21,7 @@ Partial Public Class frmContentManager
         If RemoteMaintenanceType = RemoteMaintenanceTypes.Images Then
             ' When loading fails, this returns False before any list or status is touched. The
             ' caller has already cleared the lists by then.
-            If Not LoadRemoteXMLitems(RemoteMaintenanceTypes.Images, Nothing, Nothing) Then Return False
+            If Not LoadRemoteXMLitems(RemoteMaintenanceTypes.Images, Nothing, Nothing) Then Me.Cursor = Cursors.Default : Return False
             ' The node count only chooses between the empty-filter message and rendering. Every
             ' node is then cast to XElement in the loop.
             ContentsCount = RemoteImagesData.XMLitems.Nodes.Count
@@ -32,7 +32,7 @@ Partial Public Class frmContentManager
                 ColSelectElements.Add(CollectionElement)
             Next
         Else
-            If Not LoadRemoteXMLitems(RemoteMaintenanceTypes.Icons, Nothing, Nothing) Then Return False
+            If Not LoadRemoteXMLitems(RemoteMaintenanceTypes.Icons, Nothing, Nothing) Then Me.Cursor = Cursors.Default : Return False
             ContentsCount = RemoteIconsData.XMLitems.Nodes.Count
             oListView = lstRemoteIcons
             oImageList = lstRemoteIconPreviews
