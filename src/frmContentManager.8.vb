@@ -360,9 +360,9 @@ Partial Public Class frmContentManager
         ' AfterLabelEdit fires before the new text is applied, so FullPath and Name still hold the
         ' old name here, which is what the rename needs to locate the category.
         RenameRemoteCategory(RemoteMaintenanceTypes.Images, e.Node.FullPath, e.Node.Name, e.Label)
-        ' Builds the renamed category from the old path. Example: path "R\Animals\Cats" renamed
+        ' Builds the renamed category from the parent path. Example: path "R\Animals\Cats" renamed
         ' from "Cats" to "Kittens" gives "\Animals\Kittens".
-        RemoteImagesData.CurrentCategory = e.Node.FullPath.Replace(Dirnames.MySourceImages, "").Replace(e.Node.Name, e.Label)
+        RemoteImagesData.CurrentCategory = e.Node.Parent.FullPath.Replace(Dirnames.MySourceImages, "") & "\" & e.Label
         ReLoadCurrentRemoteCategory(RemoteMaintenanceTypes.Images)
     End Sub
     Private Sub lstRemoteImages_AfterLabelEdit(ByVal sender As System.Windows.Forms.ListView, _
@@ -410,7 +410,7 @@ Partial Public Class frmContentManager
 
         ' As for images, the node still carries its old name and path here.
         RenameRemoteCategory(RemoteMaintenanceTypes.Icons, e.Node.FullPath, e.Node.Name, e.Label)
-        RemoteIconsData.CurrentCategory = e.Node.FullPath.Replace(Dirnames.MyCraftedIcons, "").Replace(e.Node.Name, e.Label)
+        RemoteIconsData.CurrentCategory = e.Node.Parent.FullPath.Replace(Dirnames.MyCraftedIcons, "") & "\" & e.Label
         ReLoadCurrentRemoteCategory(RemoteMaintenanceTypes.Icons)
     End Sub
     Private Sub lstRemoteIcons_AfterLabelEdit(ByVal sender As System.Windows.Forms.ListView, _
