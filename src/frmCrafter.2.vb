@@ -220,6 +220,15 @@ End Sub
         Dim elemTemplate As XName = nsOnScreen.GetName("template")
 
         'Clear any existing previews and reset check
+        For Each oldPreview As PictureBox In tblCategoryPreviews.Controls.OfType(Of PictureBox).ToList()
+            ToolTip.SetToolTip(oldPreview, Nothing)
+            ' A template click rebuilds the selector from its own preview's Click, so the previews
+            ' are disposed once the queued messages have been handled.
+            BeginInvoke(New MethodInvoker(Sub()
+                                              oldPreview.Image?.Dispose()
+                                              oldPreview.Dispose()
+                                          End Sub))
+        Next
         tblCategoryPreviews.Controls.Clear()
         ' Columns are reset to zero and then added one per template, so the panel holds a single
         ' row with one column per template.
@@ -272,7 +281,7 @@ End Sub
                 Catch ex As Exception
                     ' A failed load still adds the empty box below, so each template keeps its
                     ' column; all failing paths are reported together after the loop.
-                    errorstring &= "• " & xThumbnailLocation
+                    errorstring &= "• " & xThumbnailLocation & vbNewLine
                 End Try
 
 

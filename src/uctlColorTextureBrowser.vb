@@ -54,6 +54,11 @@ Public Class uctlColorTextureBrowser
     End Sub
 
     Private Sub ShowCategory()
+        For Each oldThumbnail As PictureBox In flpThumbnails.Controls.OfType(Of PictureBox).ToList()
+            ToolTip.SetToolTip(oldThumbnail, Nothing)
+            oldThumbnail.Image?.Dispose()
+            oldThumbnail.Dispose()
+        Next
         flpThumbnails.Controls.Clear()
         For Each Item In Items
             If Item.Key.Substring(0, Item.Key.LastIndexOf("/")) = cboCategory.SelectedItem Then
