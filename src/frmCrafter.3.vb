@@ -122,6 +122,8 @@ Partial Public Class frmCrafter
 					Dim thISMenuIconInfo = New FileInfo(thISMenuIcon)
 					If thISMenuIconInfo.Exists Then
 						pb.Load(thISMenuIcon)
+					Else
+						pb.Image = Nothing
 					End If
 				ElseIf thATitle.IndexOf("custom") >= 0 Then
 					' Ids containing "custom" get no icon, and the shared picture box is cleared.
@@ -132,6 +134,8 @@ Partial Public Class frmCrafter
 					Dim thISMenuIconInfo = New FileInfo(thISMenuIcon)
 					If thISMenuIconInfo.Exists Then
 						pb.Load(thISMenuIcon)
+					Else
+						pb.Image = Nothing
 					End If
 				End If
 				Dim thISMenuTitle = thisAddon.Value
@@ -174,6 +178,8 @@ Partial Public Class frmCrafter
 									Dim thIChildMenuIconInfo = New FileInfo(thIChildMenuIcon)
 									If thIChildMenuIconInfo.Exists Then
 										pb.Load(thIChildMenuIcon)
+									Else
+										pb.Image = Nothing
 									End If
 								ElseIf thCTitle.IndexOf("custom") >= 0 Then
 									thIChildMenuIcon = Nothing
@@ -183,6 +189,8 @@ Partial Public Class frmCrafter
 									Dim thIChildMenuIconInfo = New FileInfo(thIChildMenuIcon)
 									If thIChildMenuIconInfo.Exists Then
 										pb.Load(thIChildMenuIcon)
+									Else
+										pb.Image = Nothing
 									End If
 								End If
 								Dim thIChildMenuTitle = thisChild.Value
