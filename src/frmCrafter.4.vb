@@ -180,9 +180,9 @@ Partial Public Class frmCrafter
 
         Dim browseCategoryResult As Windows.Forms.DialogResult = dlgMyIconsCategoryBrowser.ShowDialog
         If browseCategoryResult = Windows.Forms.DialogResult.OK Then
-            ' Only a different category name counts as a change. Another category with the same
-            ' name keeps the old Tag path.
-            If Not dlgMyIconsCategoryBrowser.SelectedCategoryName = btnTargetCategory.Text Then
+            ' A different category name or path counts as a change. Another category with the
+            ' same name replaces the old Tag path.
+            If Not (dlgMyIconsCategoryBrowser.SelectedCategoryName = btnTargetCategory.Text AndAlso dlgMyIconsCategoryBrowser.SelectedCategoryFullPath = CStr(btnTargetCategory.Tag)) Then
                 btnTargetCategory.Tag = dlgMyIconsCategoryBrowser.SelectedCategoryFullPath
                 btnTargetCategory.Text = dlgMyIconsCategoryBrowser.SelectedCategoryName
                 OnScreenFlags.CurrentSelectionsHaveChanged = True
