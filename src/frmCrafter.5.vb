@@ -43,7 +43,7 @@ Partial Public Class frmCrafter
 
         If LoadedImageGUID = Nothing Then 'maybe such conditional is intended because we should still rely on an already saved LoadedImageGUID (when saving an already crafted icon, through frmBrowser), but we should also create it when saving an image that doesn't come from OnScreenSettings
 
-            LoadedImageGUID = clsGenericFunctions.GenerateUniqId()
+            Dim NewImageGUID = clsGenericFunctions.GenerateUniqId()
 
             Dim LoadedImageFullPath As New IO.FileInfo(Vars.OnScreenSettings.<oss:sources>.<oss:selected_image>.Value)
             Dim LoadedImageDestinationFolder As New IO.DirectoryInfo(Vars.ProgramPaths.UserCreatedImages & Category)
@@ -52,7 +52,8 @@ Partial Public Class frmCrafter
 
             ' The file is named by the new GUID plus the original extension; CopyTo without
             ' overwrite throws if that file already exists.
-            LoadedImageFullPath.CopyTo(LoadedImageDestinationFolder.FullName & "\" & LoadedImageGUID & LoadedImageFullPath.Extension)
+            LoadedImageFullPath.CopyTo(LoadedImageDestinationFolder.FullName & "\" & NewImageGUID & LoadedImageFullPath.Extension)
+            LoadedImageGUID = NewImageGUID
 
             'creating the records to update the database
             Dim newXe As XElement = <image xmlns="http://Fenbelia_DBtables_Images">
