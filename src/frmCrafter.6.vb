@@ -96,7 +96,7 @@ Partial Public Class frmCrafter
         ' Only the first save of a loaded picture copies and registers it. Later saves reuse the
         ' GUID, leave NewImage as Nothing and so skip the picture upload below.
         If LoadedImageGUID = Nothing Then
-            LoadedImageGUID = clsGenericFunctions.GenerateUniqId()
+            Dim NewImageGUID = clsGenericFunctions.GenerateUniqId()
 
             'copy the image data
             Dim image As FileInfo = Nothing
@@ -129,7 +129,8 @@ Partial Public Class frmCrafter
             ' The copy is named by the GUID plus the original extension. A source "photo.PNG"
             ' becomes "<guid>.PNG", and the type element below stores "PNG" without the dot, so
             ' the path can be rebuilt from the record.
-            image.CopyTo(targetdir.FullName & "\" & LoadedImageGUID & image.Extension)
+            image.CopyTo(targetdir.FullName & "\" & NewImageGUID & image.Extension)
+            LoadedImageGUID = NewImageGUID
 
             ImageXdata = New XElement(tag_image)
             ' Setting xmlns to the element's own namespace makes it serialize with a default
@@ -210,9 +211,17 @@ Partial Public Class frmCrafter
                              Where (IconXElement.Elements(icontype).Value = Functions.IconTypes.LocalCraft.ToString) _
                                    AndAlso (SelectedCat = IconXElement.Elements(iconcat).Value) _
                                    AndAlso (txtImageName.Text = IconXElement.Elements(iconname).Value)
-            ' Only exact name matches in the same category and local-craft type are counted. With
-            ' two such icons already stored, the name gets " (3)".
-            If ITCrawledIcons.Count > 0 Then txtImageName.Text &= " (" & (ITCrawledIcons.Count + 1).ToString & ")"
+            ' When the name is taken in the same category and local-craft type, the lowest free
+            ' " (n)" suffix is appended, starting at " (2)".
+            If ITCrawledIcons.Count > 0 Then
+                Dim suffixNumber As Integer = 2
+                Do While Vars.Databases.Icons.Data.Elements(root_icon).Any(Function(x) (x.Elements(icontype).Value = Functions.IconTypes.LocalCraft.ToString) _
+                                   AndAlso (SelectedCat = x.Elements(iconcat).Value) _
+                                   AndAlso (txtImageName.Text & " (" & suffixNumber.ToString & ")" = x.Elements(iconname).Value))
+                    suffixNumber += 1
+                Loop
+                txtImageName.Text &= " (" & suffixNumber.ToString & ")"
+            End If
 
             LastCreatedIcon = New clsIcon(clsIcon.SourceTypes.FromOnScreenSelections,
                                           clsIcon.CreationTypes.LocalCraft,
