@@ -196,7 +196,7 @@ Partial Public Class frmLauncher
             ' pack with sixty folder…". A title of exactly 40 characters stays whole.
             If titletext.Length > 40 Then
                 titletext = titletext.Substring(0, 40)
-                titletext = titletext.Substring(0, titletext.LastIndexOf(" "))
+                If titletext.LastIndexOf(" ") >= 0 Then titletext = titletext.Substring(0, titletext.LastIndexOf(" "))
                 titletext = Trim(titletext) + "…"
             End If
 
@@ -267,6 +267,7 @@ Partial Public Class frmLauncher
                         & "Raised exception follows:" & ControlChars.CrLf _
                         & ex.ToString(), Nothing, ErrorDialogIconTypes.ErrorIcon)
                     Application.Exit()
+                    Exit Sub
                 End Try
 
                 ' Acknowledge the user about the application restart (we do not implement dynamic reloading)

@@ -24,6 +24,23 @@ Public Class LauncherTests
     End Sub
 
     <Fact>
+    Public Sub A_long_news_title_without_spaces_is_cut_at_forty_characters()
+        TestEnv.Boot()
+        Dim title = Fenbelia.My.Settings.LatestNewsItemTitle, link = Fenbelia.My.Settings.LatestNewsItemLink
+        Dim launcher As New frmLauncher
+        Try
+            Fenbelia.My.Settings.LatestNewsItemTitle = New String("x"c, 50)
+            Fenbelia.My.Settings.LatestNewsItemLink = "http://www.iconsite.example/news/1"
+            GetType(Control).GetMethod("OnVisibleChanged", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(launcher, {EventArgs.Empty})
+            Assert.Equal(New String("x"c, 40) & "…", launcher.btnNewsTarget.Text)
+        Finally
+            Fenbelia.My.Settings.LatestNewsItemTitle = title
+            Fenbelia.My.Settings.LatestNewsItemLink = link
+            launcher.Dispose()
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub Manual_button_opens_a_help_file_shipped_beside_the_program()
         TestEnv.Boot()
         Assert.True(File.Exists(ProgramPaths.HelpFile))
