@@ -66,7 +66,7 @@ Partial Public Class frmContentManager
     ''' stored size.
     ''' </summary>
     Private Sub frmContentManager_LocationChanged(sender As Object, e As EventArgs) Handles Me.LocationChanged
-        If Not Booting Then
+        If Not Booting AndAlso Me.WindowState <> FormWindowState.Minimized Then
             With My.Settings
                 .ContentManagerCoordsChanged = True
                 .ContentManagerSize = Me.Size
@@ -77,7 +77,7 @@ Partial Public Class frmContentManager
     End Sub
 
     Private Sub frmContentManager_SizeChanged(sender As Object, e As EventArgs) Handles Me.SizeChanged
-        If Not Booting Then
+        If Not Booting AndAlso Me.WindowState <> FormWindowState.Minimized Then
             With My.Settings
                 .ContentManagerCoordsChanged = True
                 .ContentManagerSize = Me.Size
