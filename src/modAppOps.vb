@@ -23,6 +23,7 @@ Module modAppOps
                                           "fenbelia Can't continue until this issue si fixed." & vbCrLf & vbCrLf & _
                                           "Raised exception follows:" & vbCrLf & ex.ToString, Nothing, Functions.ErrorDialogIconTypes.ErrorIcon)
             Application.Exit()
+            Return False
         End Try
 
         'Check if user created icons directory exists and create it if it doesn't exist.
@@ -35,6 +36,8 @@ Module modAppOps
                                           "This is because a security program is messing up with fenbelia." & vbCrLf & _
                                           "fenbelia Can't continue until this issue is fixed." & vbCrLf & vbCrLf & _
                                           "Raised exception follows:" & vbCrLf & ex.ToString, Nothing, Functions.ErrorDialogIconTypes.ErrorIcon)
+            Application.Exit()
+            Return False
         End Try
 
         '◦─── Probe ImageMagick ────
@@ -980,11 +983,17 @@ Module modAppOps
             request.ContentLength = postDataBytes.Length
             request.UserAgent = "Mozilla/5.0 (compatible; fenbelia/" & My.Application.Info.Version.ToString & ")"
             requestStream = request.GetRequestStream()
-            requestStream.Write(postDataBytes, 0, postDataBytes.Length)
-            requestStream.Close()
+            Try
+                requestStream.Write(postDataBytes, 0, postDataBytes.Length)
+            Finally
+                requestStream.Close()
+            End Try
 
-            Dim objReader As New IO.StreamReader(request.GetResponse.GetResponseStream())
-            response = objReader.ReadToEnd
+            Using webResp As System.Net.WebResponse = request.GetResponse()
+                Using objReader As New IO.StreamReader(webResp.GetResponseStream())
+                    response = objReader.ReadToEnd
+                End Using
+            End Using
             Return response
         Catch ex As Exception
             Return ex
