@@ -33,15 +33,16 @@ Module modCopyFiles
             icoCategoryBrowser.RootPath = Vars.ProgramPaths.UserCreatedIcons
             icoCategoryBrowser.SelectedCategoryFullPath = DestinationCategoryFullPath
             Dim DialogResult = icoCategoryBrowser.ShowDialog()
-            If Not DialogResult = Windows.Forms.DialogResult.OK Then Exit Sub
+            If DialogResult = Windows.Forms.DialogResult.OK Then
 
-            DestinationCategoryFullPath = icoCategoryBrowser.SelectedCategoryFullPath
-            DestinationCategoryPath = DestinationCategoryFullPath.Replace(Vars.ProgramPaths.UserCreatedIcons, "").Trim(New Char() {"\"c})
+                DestinationCategoryFullPath = icoCategoryBrowser.SelectedCategoryFullPath
+                DestinationCategoryPath = DestinationCategoryFullPath.Replace(Vars.ProgramPaths.UserCreatedIcons, "").Trim(New Char() {"\"c})
 
-            For Each IcoToImport In IcoList
-                Dim file As New IO.FileInfo(IcoToImport)
-                Dim ico As New clsIcon(clsIcon.SourceTypes.FromExistingIcon, clsIcon.CreationTypes.LocalImport, DestinationCategoryFullPath, DestinationCategoryPath, Nothing, file.Name.Replace(file.Extension, ""), Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, file.FullName)
-            Next
+                For Each IcoToImport In IcoList
+                    Dim file As New IO.FileInfo(IcoToImport)
+                    Dim ico As New clsIcon(clsIcon.SourceTypes.FromExistingIcon, clsIcon.CreationTypes.LocalImport, DestinationCategoryFullPath, DestinationCategoryPath, Nothing, file.Name.Replace(file.Extension, ""), Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, file.FullName)
+                Next
+            End If
         End If
 
 
