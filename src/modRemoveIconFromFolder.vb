@@ -25,7 +25,7 @@ Module modRemoveIconFromFolder
                                                                                Where CStr(id_iconMatching.Elements(xElementObjectPath).Value).Replace("/", "\") = CStr(Dir).Replace("/", "\"))
 
             If xNodesElementIconMatching.Count > 0 Then
-                For Each toDelete As XElement In xNodesElementIconMatching
+                For Each toDelete As XElement In xNodesElementIconMatching.ToList()
                     fileremoved = True
                     toDelete.Remove()
                 Next
@@ -38,8 +38,10 @@ Module modRemoveIconFromFolder
             If iconfile <> Nothing Then
                 If iconfile.Contains("\") = False Then
                     Dim icon As New System.IO.FileInfo(Dir & "\" & iconfile)
-                    System.IO.File.SetAttributes(icon.FullName, System.IO.FileAttributes.Normal)
-                    If fileremoved = True Then icon.Delete()
+                    If icon.Exists Then
+                        System.IO.File.SetAttributes(icon.FullName, System.IO.FileAttributes.Normal)
+                        If fileremoved = True Then icon.Delete()
+                    End If
                 Else
                     Dim absoluteicon As New System.IO.FileInfo(iconfile)
                     If absoluteicon.Exists Then

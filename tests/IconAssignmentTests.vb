@@ -50,6 +50,18 @@ Public Class IconAssignmentTests
     End Sub
 
     <Fact>
+    Public Sub RemoveGoesOnWhenTheAssignedIconIsAlreadyGone()
+        Dim folder = TestEnv.NewTempFolder()
+        Dim guid = clsGenericFunctions.GenerateUniqId()
+        Functions.SetIconToFSobject(NewIcon(TestEnv.NewTempFolder(), guid & ".ico"), folder, Functions.IconAssignationTypes.LocallyCrafted)
+        File.Delete(folder & "\" & guid & ".ico")
+
+        RemoveIconFromFolder({folder})
+        Assert.Null(Functions.GetIconFileAssignedToPath(folder))
+        Assert.Equal(0, TrackedEntries(folder))
+    End Sub
+
+    <Fact>
     Public Sub SettingAgainReplacesThePreviousCopy()
         Dim folder = TestEnv.NewTempFolder(), library = TestEnv.NewTempFolder()
         Dim first = NewIcon(library, clsGenericFunctions.GenerateUniqId() & ".ico")
