@@ -520,8 +520,12 @@ RetryPoint:
             ' A new request is built on every attempt, including each retry.
             objRequest = Net.WebRequest.Create(ServerRequest)
             objResponse = objRequest.GetResponse()
-            sreader = New IO.StreamReader(objResponse.GetResponseStream)
-            strResult = sreader.ReadToEnd()
+            Using objResponse
+                sreader = New IO.StreamReader(objResponse.GetResponseStream)
+                Using sreader
+                    strResult = sreader.ReadToEnd()
+                End Using
+            End Using
             sreader.Close()
         Catch ex As Exception
             Dim RepeatOrNot As MsgBoxResult = MsgBox("Can't get access to fenbelia's Content Management server script!" & vbCrLf & vbCrLf & "Please wait a few seconds and try again. If the problem persists, please visit our support forum and open a request for assistance." & vbCrLf & vbCrLf & "Response:" & vbCrLf & vbCrLf & ex.ToString, MsgBoxStyle.Exclamation + MsgBoxStyle.YesNo + MsgBoxStyle.OkCancel, "Network error")
@@ -674,6 +678,7 @@ RetryPoint:
                 ' Don't even try to compare item, move or item name as this is not our own catalog.
                 Return TransferrableFlags.None
             End If
+            If IsNothing(CheckLocalFirstOrDefault) Then Return TransferrableFlags.None
             ' Item has been located (as it's ours), so if name or category have changed the item data need uploading
             If CheckLocalFirstOrDefault.<img:name>.Value <> CheckRemoteFirstOrDefault.<img:name>.Value Or _
                 CheckLocalFirstOrDefault.<img:category>.Value.Trim("\") <> CheckRemoteFirstOrDefault.<img:category>.Value.Trim("\") Then
@@ -707,6 +712,7 @@ RetryPoint:
                 ' Don't even try to compare item, move or item name as this is not our own catalog.
                 Return TransferrableFlags.None
             End If
+            If IsNothing(CheckLocalFirstOrDefault) Then Return TransferrableFlags.None
             ' Item has been located (as it's ours), so if name or category have changed the item data need uploading
             If CheckLocalFirstOrDefault.<ico:name>.Value <> CheckRemoteFirstOrDefault.<ico:name>.Value Or _
                 CheckLocalFirstOrDefault.<ico:category>.Value.Trim("\") <> CheckRemoteFirstOrDefault.<ico:category>.Value.Trim("\") Then
