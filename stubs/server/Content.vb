@@ -48,8 +48,8 @@ Module Content
     End Sub
 
     ''' <summary>
-    ''' content_manager/images and /icons: the catalog and item actions of the account in "ia" (frmContentManager.6.vb:155-230,
-    ''' modSync.vb:463-585, frmContentManager.12.vb). Every reply is &lt;ContentManagerCatalog&gt; with message "OK" or an error.
+    ''' content_manager/images and /icons: the catalog and item actions of the account in "ia" (frmContentManager.RemoteLoading.vb:155-230,
+    ''' modSync.vb:463-585, frmContentManager.RemoteMaintenance.vb). Every reply is &lt;ContentManagerCatalog&gt; with message "OK" or an error.
     ''' </summary>
     Public Sub Manage(ByVal Context As HttpListenerContext, ByVal Kind As String)
         Dim Query = Context.Request.QueryString
@@ -100,7 +100,7 @@ Module Content
     End Sub
 
     ''' <summary>
-    ''' POST receive_submission: the zip of Functions.5.vb:140-265 and 380-466 ("type", image.xml or icon.xml, the file
+    ''' POST receive_submission: the zip of Functions.Transfers.vb:140-265 and 380-466 ("type", image.xml or icon.xml, the file
     ''' and its thumbnail), sent by My.Computer.Network.UploadFile as multipart/form-data. With tf=Item_data_only the zip
     ''' has only the record. A new item is stamped with its publishing date; an item already here keeps its publishing
     ''' date, share flag and uploading computer.
@@ -180,7 +180,7 @@ Module Content
     End Function
 
     ''' <summary>
-    ''' get_image_data/&lt;guid&gt; and get_icon_data/&lt;guid&gt; (Functions.6.vb:57-66, Functions.5.vb:275-330): the record,
+    ''' get_image_data/&lt;guid&gt; and get_icon_data/&lt;guid&gt; (Functions.General.vb:57-66, Functions.Transfers.vb:275-330): the record,
     ''' inside &lt;images&gt; or &lt;icons&gt;, encrypted into raw_data.
     ''' </summary>
     Public Sub ItemData(ByVal Context As HttpListenerContext, ByVal Kind As String, ByVal Guid As String)

@@ -66,7 +66,7 @@ Module Server
             Case "/fenbelia/clientside/receive_submission"
                 Content.Receive(Context)
             Case "/fenbelia/clientside/get_image", "/fenbelia/clientside/get_icon"
-                ' lc is the category the program files the item under (Functions.6.vb:106-118).
+                ' lc is the category the program files the item under (Functions.General.vb:106-118).
                 Console.WriteLine("  to local category " & Decrypt(Query("lc")))
                 SendFile(Context, Content.ItemPath(Segments(3).Substring(4), Query("guid"), "file"), "application/octet-stream")
             Case "/fenbelia/clientside/embedded_browsers/images", "/fenbelia/clientside/embedded_browsers/icons"
@@ -143,7 +143,7 @@ Module Server
     ''' <summary>
     ''' The folder collections/&lt;id&gt;/ holds a collection as it unpacks into the program's Downloaded Collections
     ''' folder: type folder, group folder, items (Colors/&lt;group&gt;/x.xml, Templates/&lt;group&gt;/&lt;template&gt;/...), with
-    ''' the encrypted "database" and "database.idx" that the program's loader checks (Functions.2.vb:295-400) in the
+    ''' the encrypted "database" and "database.idx" that the program's loader checks (Functions.CollectionsLoading.vb:295-400) in the
     ''' group folder. Nothing when there is no such item.
     ''' </summary>
     Private Function CollectionDir(ByVal Id As String) As DirectoryInfo
