@@ -1,5 +1,5 @@
 #!/bin/bash
-# Starts Fenbelia under Mono, in the Windows-path setup of shared/PLAN.md: ./run.sh [switches] [targets]
+# Starts Fenbelia under Mono with the Windows-path stand-in (stubs/winpaths): ./run.sh [switches] [targets]
 # (needs an X display; where there is none: xvfb-run -a ./run.sh ...)
 here="$(cd "$(dirname "$0")" && pwd)"
 [ -f "$here/stubs/winpaths/winpaths.so" ] || gcc -shared -fPIC -O2 -o "$here/stubs/winpaths/winpaths.so" "$here/stubs/winpaths/winpaths.c" -ldl || exit 1

@@ -1,6 +1,6 @@
 #!/bin/bash
-# Builds the program, the stubs and the tests, then runs the tests under Mono and Xvfb in the setup of
-# shared/PLAN.md. Ends with "N passed, N failed"; exits non-zero on any failure.
+# Builds the program, the stubs and the tests, then runs the tests under Mono and Xvfb with the
+# Windows-path stand-in. Ends with "N passed, N failed"; exits non-zero on any failure.
 here="$(cd "$(dirname "$0")" && pwd)"
 cd "$here" || exit 1
 gcc -shared -fPIC -O2 -o stubs/winpaths/winpaths.so stubs/winpaths/winpaths.c -ldl || exit 1
