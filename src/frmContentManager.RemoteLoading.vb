@@ -62,8 +62,8 @@ Partial Public Class frmContentManager
 
                 ' Set the current mode to Viewing so no edits can be made (can happen by double-clicking on the TreeView)
                 RemoteImagesData.CurrentMode = RemoteControlsOperatingMode.Idle
-                ' Nodes(0) throws when the catalog gave no usable category, because the tree then
-                ' has no nodes.
+                ' Nodes(0) is the root node that ClearRemoteMaintenanceControls adds before loading,
+                ' so it is there even when the catalog gave no usable category.
                 treeRemoteImages.SelectedNode = treeRemoteImages.Nodes(0)
             Else
                 btnRemoteIconsSyncToPC.Enabled = True
