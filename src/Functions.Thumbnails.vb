@@ -227,18 +227,17 @@ Partial Module Functions
                     .Height = CInt(ImageSizesParts(1))
                 End With
 
-                Dim ARIFN = IIf(OnScreenSettings.Elements(xnSystem_Skeleton).Elements(xnSystem_Skeleton_KeepAspectRatio).Value = "true", " ARP", " ARI")
                 ' The aspect-ratio loop below overwrites this shared setting, so its current value
                 ' is saved here and written back after the loop. If a build throws inside the
                 ' loop, the restore is skipped and the setting keeps the last value written.
-                Dim ARIFNV = OnScreenSettings.Elements(xnSystem_Skeleton).Elements(xnSystem_Skeleton_KeepAspectRatio).Value
+                Dim SavedKeepAspectRatio = OnScreenSettings.Elements(xnSystem_Skeleton).Elements(xnSystem_Skeleton_KeepAspectRatio).Value
 
-                For Each ARIFNPV In {"true", "false"}
+                For Each KeepAspectRatio In {"true", "false"}
 
-                    OnScreenSettings.Elements(xnSystem_Skeleton).Elements(xnSystem_Skeleton_KeepAspectRatio).Value = ARIFNPV
+                    OnScreenSettings.Elements(xnSystem_Skeleton).Elements(xnSystem_Skeleton_KeepAspectRatio).Value = KeepAspectRatio
                     ' Both values are built in turn, and the " ARP"/" ARI" suffix goes into the
                     ' key and the file name so the two variants do not overwrite each other.
-                    Dim FolderName_distro_style_name = IIf(ARIFNPV = "true", " ARP", " ARI")
+                    Dim FolderName_distro_style_name = IIf(KeepAspectRatio = "true", " ARP", " ARI")
 
                     ' Every node under this element is cast to XElement, so it must hold only
                     ' elements, and each needs an "id" attribute or First throws.
@@ -264,7 +263,7 @@ Partial Module Functions
 
                 Next
 
-                OnScreenSettings.Elements(xnSystem_Skeleton).Elements(xnSystem_Skeleton_KeepAspectRatio).Value = ARIFNV
+                OnScreenSettings.Elements(xnSystem_Skeleton).Elements(xnSystem_Skeleton_KeepAspectRatio).Value = SavedKeepAspectRatio
 
                 Cnt += 1
                 ProgressController.Update($"Processing {FolderName_style_name_key} 'Picture' Style for Natural '{folder_name_name}'...", 0)

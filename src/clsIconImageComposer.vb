@@ -1597,13 +1597,12 @@ Public Class clsIconImageComposer
                 params(paramsIdx) = SpecialDroplet
                 paramsIdx = paramsIdx + 1
 
-                Dim XO
                 Dim shrinkedImage As ImageMagickObject.MagickImage
 
                 shrinkedImage = New ImageMagickObject.MagickImage
 
                 Try
-                    XO = shrinkedImage.Convert(params)
+                    shrinkedImage.Convert(params)
                 Catch ex As Exception
                     MsgBox(ex.ToString())
                     End

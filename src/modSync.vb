@@ -260,12 +260,12 @@ Module modSync
                 For Each itm As KeyValuePair(Of String, System.IO.FileInfo) In LocalItemsDataset
                     ' The key is looked up in the local database. A file without a matching record
                     ' or owner yields None and is left out.
-                    Dim Upq As TransferrableFlags = ItemUploadability(MaintenanceType, itm.Key)
-                    If Not Upq = TransferrableFlags.None Then
+                    Dim Transferability As TransferrableFlags = ItemUploadability(MaintenanceType, itm.Key)
+                    If Not Transferability = TransferrableFlags.None Then
                         Dim EligibleTItem As New TransferrableItems
                         EligibleTItem.ItemGUID = itm.Key
                         EligibleTItem.ItemFile = itm.Value
-                        EligibleTItem.TransferrableFlag = Upq
+                        EligibleTItem.TransferrableFlag = Transferability
                         FilteredCollectiveDataset.Add(itm.Key, EligibleTItem)
                     End If
                 Next
@@ -278,15 +278,15 @@ Module modSync
                     ' by other accounts. ItemDownloadability does not check ownership.
                     For Each remoteItem As XElement In RemoteImagesData.XMLitems.<img:image>
                         Dim rGUID As String = remoteItem.<img:image_guid>.Value
-                        Dim Upq As TransferrableFlags = ItemDownloadability(MaintenanceType, rGUID)
-                        If Not Upq = TransferrableFlags.None Then
+                        Dim Transferability As TransferrableFlags = ItemDownloadability(MaintenanceType, rGUID)
+                        If Not Transferability = TransferrableFlags.None Then
                             Dim EligibleTItem As New TransferrableItems
                             EligibleTItem.ItemGUID = rGUID
                             ' Note:     We cannot yet check if a file is located at the remote source.
                             '           The sync subroutine flows to the download code for items
                             '           whose ItemFile is Nothing.
                             EligibleTItem.ItemFile = Nothing
-                            EligibleTItem.TransferrableFlag = Upq
+                            EligibleTItem.TransferrableFlag = Transferability
                             ' Keys are remote GUIDs. A GUID listed twice in the catalog makes Add
                             ' throw.
                             FilteredCollectiveDataset.Add(rGUID, EligibleTItem)
@@ -295,15 +295,15 @@ Module modSync
                 Else
                     For Each remoteItem As XElement In RemoteIconsData.XMLitems.<ico:icon>
                         Dim rGUID As String = remoteItem.<ico:icon_guid>.Value
-                        Dim Upq As TransferrableFlags = ItemDownloadability(MaintenanceType, rGUID)
-                        If Not Upq = TransferrableFlags.None Then
+                        Dim Transferability As TransferrableFlags = ItemDownloadability(MaintenanceType, rGUID)
+                        If Not Transferability = TransferrableFlags.None Then
                             Dim EligibleTItem As New TransferrableItems
                             EligibleTItem.ItemGUID = rGUID
                             ' Note:     We cannot yet check if a file is located at the remote source.
                             '           The sync subroutine flows to the download code for items
                             '           whose ItemFile is Nothing.
                             EligibleTItem.ItemFile = Nothing
-                            EligibleTItem.TransferrableFlag = Upq
+                            EligibleTItem.TransferrableFlag = Transferability
                             FilteredCollectiveDataset.Add(rGUID, EligibleTItem)
                         End If
                     Next
