@@ -207,21 +207,19 @@ Partial Public Class frmCrafter
             ' The icons database is reloaded on every pass so the icon saved by the previous pass
             ' is counted by the duplicate query.
             Vars.Databases.Icons.Reload()
+            Dim CandidateName As String = txtImageName.Text
             ITCrawledIcons = From IconXElement As XElement In Vars.Databases.Icons.Data.Elements(root_icon)
                              Where (IconXElement.Elements(icontype).Value = Functions.IconTypes.LocalCraft.ToString) _
                                    AndAlso (SelectedCat = IconXElement.Elements(iconcat).Value) _
-                                   AndAlso (txtImageName.Text = IconXElement.Elements(iconname).Value)
-            ' When the name is taken in the same category and local-craft type, the lowest free
-            ' " (n)" suffix is appended, starting at " (2)".
-            If ITCrawledIcons.Count > 0 Then
-                Dim suffixNumber As Integer = 2
-                Do While Vars.Databases.Icons.Data.Elements(root_icon).Any(Function(x) (x.Elements(icontype).Value = Functions.IconTypes.LocalCraft.ToString) _
-                                   AndAlso (SelectedCat = x.Elements(iconcat).Value) _
-                                   AndAlso (txtImageName.Text & " (" & suffixNumber.ToString & ")" = x.Elements(iconname).Value))
-                    suffixNumber += 1
-                Loop
-                txtImageName.Text &= " (" & suffixNumber.ToString & ")"
-            End If
+                                   AndAlso (CandidateName = IconXElement.Elements(iconname).Value)
+            ' While the name is taken in the same category and local-craft type, the next " (n)"
+            ' suffix is tried, starting at " (2)": the query runs again for each candidate name.
+            Dim suffixNumber As Integer = 1
+            Do While ITCrawledIcons.Count > 0
+                suffixNumber += 1
+                CandidateName = txtImageName.Text & " (" & suffixNumber.ToString & ")"
+            Loop
+            If suffixNumber > 1 Then txtImageName.Text = CandidateName
 
             LastCreatedIcon = New clsIcon(clsIcon.SourceTypes.FromOnScreenSelections,
                                           clsIcon.CreationTypes.LocalCraft,
