@@ -38,6 +38,7 @@ Public Class StartupTests
     Public Sub A_collections_cache_saved_with_no_items_loads_again()
         TestEnv.Boot()
         Dim kept As New Dictionary(Of String, String)(ItemObjectCollections.Items)
+        Dim hadCache = File.Exists(Vars.ProgramPaths.AppItemObjectCollectionsCacheFile)
         Try
             ItemObjectCollections.Clear()
             ItemObjectCollections.SaveToCache()
@@ -48,7 +49,8 @@ Public Class StartupTests
             For Each item In kept
                 ItemObjectCollections.Items.Add(item.Key, item.Value)
             Next
-            ItemObjectCollections.SaveToCache()
+            ' A cache left behind would be loaded on top of the collection by a later build in this process.
+            If hadCache Then ItemObjectCollections.SaveToCache() Else File.Delete(Vars.ProgramPaths.AppItemObjectCollectionsCacheFile)
         End Try
     End Sub
 
