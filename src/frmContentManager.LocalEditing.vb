@@ -324,6 +324,7 @@ Partial Public Class frmContentManager
         If Not clsGenericFunctions.IsValidFileName(e.Label) Then
             MsgBox("Please specifiy a valid folder name", MsgBoxStyle.Exclamation, "Invalid name")
             e.CancelEdit = True
+            Exit Sub
         End If
         ' A False result reverts the label, so the tree only shows names that were applied.
         If Not RenameCategory(ItemTypes.Image, e.Node.Tag, e.Label) Then e.CancelEdit = True
@@ -360,6 +361,7 @@ Partial Public Class frmContentManager
         If Not clsGenericFunctions.IsValidFileName(e.Label) Then
             MsgBox("Please specifiy a valid folder name", MsgBoxStyle.Exclamation, "Invalid name")
             e.CancelEdit = True
+            Exit Sub
         End If
         If Not RenameCategory(ItemTypes.Icon, e.Node.Tag, e.Label) Then e.CancelEdit = True
     End Sub

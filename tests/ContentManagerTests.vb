@@ -63,6 +63,31 @@ Public Class ContentManagerTests
     End Sub
 
     <Fact>
+    Public Sub A_category_name_that_is_not_a_valid_folder_name_renames_nothing()
+        Dim titles As New List(Of String)
+        Using f As New frmContentManager, answerer As New ModalAnswerer(
+                Sub(d)
+                    titles.Add(d.Text)
+                    d.Close()
+                End Sub)
+            f.Show()
+            For Each pair In {Tuple.Create(f.treeImages, Vars.ProgramPaths.UserCreatedImages), Tuple.Create(f.treeIcons, Vars.ProgramPaths.UserCreatedIcons)}
+                Dim category = "cm " & System.Guid.NewGuid.ToString("N")
+                Directory.CreateDirectory(pair.Item2 & "\" & category)
+                frmContentManager.LoadFolderTree(pair.Item1, pair.Item2)
+                Dim node = pair.Item1.Nodes(0).Nodes.Cast(Of TreeNode).Single(Function(n) n.Text = category)
+                node.BeginEdit()
+
+                Raise(pair.Item1, "OnAfterLabelEdit", New NodeLabelEditEventArgs(node, category & "/x"))
+
+                Assert.True(Directory.Exists(pair.Item2 & "\" & category))
+            Next
+        End Using
+
+        Assert.Equal({"Invalid name", "Invalid name"}, titles)
+    End Sub
+
+    <Fact>
     Public Sub Renaming_an_item_names_its_record_even_when_the_edit_ends_unselected()
         Dim category = "cm " & System.Guid.NewGuid.ToString("N")
         Dim guid = SaveImage(category, "Kitten")
