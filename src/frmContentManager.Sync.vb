@@ -454,7 +454,7 @@ Partial Public Class frmContentManager
         If Not di.Exists Then MsgBox("Can't rename the category. The folder has been deleted. Please close this window and re-open it to reload all databases.", MsgBoxStyle.Exclamation, "Directory not found") : Return False
         ' The folder's own name is cut from its full path and NewName is appended to give the
         ' sibling target. For example, "C:\Lib\Cats" with NewName "Dogs" gives "C:\Lib\Dogs".
-        Dim xx As DirectoryInfo = New DirectoryInfo(di.FullName.Replace(di.Name, "") & NewName)
+        Dim xx As DirectoryInfo = New DirectoryInfo(di.FullName.Remove(di.FullName.Length - di.Name.Length) & NewName)
         ' Check
         If xx.Exists Then MsgBox("Please specify a unique name for the category.", MsgBoxStyle.Exclamation, "Category already exists") : Return False
         ' Rename here is Microsoft.VisualBasic's FileSystem.Rename, which renames the directory in

@@ -63,6 +63,27 @@ Public Class ContentManagerTests
     End Sub
 
     <Fact>
+    Public Sub Renaming_a_subcategory_named_as_part_of_its_parent_renames_it_in_place()
+        Dim category = System.Guid.NewGuid.ToString("N")
+        Dim parent = Vars.ProgramPaths.UserCreatedImages & "\" & category & " box"
+        Directory.CreateDirectory(parent & "\" & category)
+        Dim titles As New List(Of String)
+        Using f = OpenOnImages(), answerer As New ModalAnswerer(
+                Sub(d)
+                    titles.Add(d.Text)
+                    d.Close()
+                End Sub)
+            Dim node = CategoryNode(f, category & " box").Nodes(0)
+            node.BeginEdit()
+
+            Raise(f.treeImages, "OnAfterLabelEdit", New NodeLabelEditEventArgs(node, category & " renamed"))
+        End Using
+
+        Assert.Empty(titles)
+        Assert.True(Directory.Exists(parent & "\" & category & " renamed"))
+    End Sub
+
+    <Fact>
     Public Sub A_category_name_that_is_not_a_valid_folder_name_renames_nothing()
         Dim titles As New List(Of String)
         Using f As New frmContentManager, answerer As New ModalAnswerer(
