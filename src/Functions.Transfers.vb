@@ -243,8 +243,8 @@ Partial Module Functions
                 My.Computer.Network.UploadFile(ZipFile1, URL, "", "", False, 5000)
             Catch ex As Exception
                 Dim status As String = Nothing
-                Dim webEx As Net.WebException = ex
-                Dim Response1 As Net.HttpWebResponse = webEx.Response
+                Dim webEx As Net.WebException = TryCast(ex, Net.WebException)
+                Dim Response1 As Net.HttpWebResponse = If(webEx Is Nothing, Nothing, webEx.Response)
                 If IsNothing(Response1) Then
                     status = ex.ToString
                 Else
@@ -444,8 +444,8 @@ Partial Module Functions
                 My.Computer.Network.UploadFile(ZipFile1, URL, "", "", False, 5000)
             Catch ex As Exception
                 Dim status As String = Nothing
-                Dim webEx As Net.WebException = ex
-                Dim Response1 As Net.HttpWebResponse = webEx.Response
+                Dim webEx As Net.WebException = TryCast(ex, Net.WebException)
+                Dim Response1 As Net.HttpWebResponse = If(webEx Is Nothing, Nothing, webEx.Response)
                 If IsNothing(Response1) Then
                     status = ex.ToString
                 Else
